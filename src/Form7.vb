@@ -176,27 +176,27 @@ Public Class Form7
         For jj = 1 To st.Length
             ' "Þ" and "Ý" draw nothing. They switch hen on and off, which sets plain denominator
             ' characters at yy - 8 instead of yy - 12.
-            If Left(st, 1) = "Þ" Then
+            If Strings.Left(st, 1) = "Þ" Then
                 hen = True
             Else
-                If Left(st, 1) = "Ý" Then
+                If Strings.Left(st, 1) = "Ý" Then
                     hen = False
                 Else
                     ' Lowercase letters are variables: they use the italic fonttype3 and sit 4 px
                     ' higher. m and w advance 22 px, and the others 15.
-                    If Left(st, 1) >= "a" And Left(st, jj) < "{" Then
-                        g.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + i, yy - 6 + 2)
-                        If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+                    If Strings.Left(st, 1) >= "a" And Strings.Left(st, jj) < "{" Then
+                        g.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + i, yy - 6 + 2)
+                        If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                             i = i + 22
                         Else
                             i = i + 15
                         End If
                         j = j + 1
-                    ElseIf Left(st, 1) = "~" Then
+                    ElseIf Strings.Left(st, 1) = "~" Then
                         g.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy)
                         i = i + 12
                         j = j + 1
-                    ElseIf Left(st, 1) = "Í" Then
+                    ElseIf Strings.Left(st, 1) = "Í" Then
                         ' pi is reused, so it is refilled white before each glyph. The glyph is
                         ' drawn in a 50x100 tile and stretched to 50x200, doubling its height so
                         ' the bracket spans a fraction's two rows. The opaque white tile blanks
@@ -208,32 +208,32 @@ Public Class Form7
                         i = i + 14 - 3
                         j = j + 1
 
-                    ElseIf Left(st, 1) = "Ì" Then
+                    ElseIf Strings.Left(st, 1) = "Ì" Then
                         gp.FillRectangle(Brushes.White, 0, 0, 50, 100)
                         gp.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                         g.DrawImage(pi, xx + i + 3, yy - 12, 50, 200)
                         i = i + 14 - 5 + 3
                         j = j + 1
-                    ElseIf Left(st, 1) = "Ú" Then
+                    ElseIf Strings.Left(st, 1) = "Ú" Then
                         gp.FillRectangle(Brushes.White, 0, 0, 50, 100)
                         gp.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                         g.DrawImage(pi, xx + i + 5, yy - 12, 50, 200)
                         i = i + 14 - 3
                         j = j + 1
-                    ElseIf Left(st, 1) = "Ù" Then
+                    ElseIf Strings.Left(st, 1) = "Ù" Then
                         gp.FillRectangle(Brushes.White, 0, 0, 50, 100)
                         gp.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                         g.DrawImage(pi, xx + i + 3, yy - 12, 50, 200)
                         i = i + 14 - 5 + 3
                         j = j + 1
-                    ElseIf Left(st, 1) = "&" Then
+                    ElseIf Strings.Left(st, 1) = "&" Then
                         ' &text& is a root: a √, then the text with an overline. A closing & is
                         ' required; without it IndexOf gives -1 and Left throws. The padding adds
                         ' at least one space per consumed character. Example: naka "12" advances i
                         ' by 2*16+24 = 56, and the overline covers the last 32 px.
                         st = st.Remove(0, 1) & "   "
                         Dim ti As Integer = st.IndexOf("&")
-                        Dim naka As String = Left(st, ti)
+                        Dim naka As String = Strings.Left(st, ti)
                         Dim hajime As String = ""
                         For k = 1 To naka.Length + 2
                             hajime += " "
@@ -245,11 +245,11 @@ Public Class Form7
                         j = j + naka.Length + 1
                         g.DrawLine(pen1b, xx + i - naka.Length * 16, yy + 1, xx + i, yy + 1)
 
-                    ElseIf Left(st, 1) = "@" Then
+                    ElseIf Strings.Left(st, 1) = "@" Then
                         ' @text@ draws the run as a single string, advancing 16 px per character.
                         st = st.Remove(0, 1) & "   "
                         Dim ti As Integer = st.IndexOf("@")
-                        Dim naka As String = Left(st, ti)
+                        Dim naka As String = Strings.Left(st, ti)
                         Dim hajime As String = ""
                         For k = 1 To naka.Length + 2
                             hajime += " "
@@ -258,12 +258,12 @@ Public Class Form7
                         g.DrawString(naka, fonttype1, Brushes.Black, xx + i + 3, yy)
                         i = i + naka.Length * 16
                         j = j + naka.Length
-                    ElseIf Left(st, 1) = "¢" Then
+                    ElseIf Strings.Left(st, 1) = "¢" Then
                         ' ¢text¢ draws the run with a 24x10 arc. A start of 185° and a sweep of
                         ' 170° give the upper half of the ellipse.
                         st = st.Remove(0, 1) & "   "
                         Dim ti As Integer = st.IndexOf("¢")
-                        Dim naka As String = Left(st, ti)
+                        Dim naka As String = Strings.Left(st, ti)
                         Dim hajime As String = ""
                         For k = 1 To naka.Length + 2
                             hajime += " "
@@ -273,14 +273,14 @@ Public Class Form7
                         i = i + naka.Length * 16
                         j = j + naka.Length
                         g.DrawArc(pen1b, i - naka.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
-                    ElseIf Left(st, 1) = "£" Then
+                    ElseIf Strings.Left(st, 1) = "£" Then
                         ' £text£ is always set in fnti, the italic Mincho, even when the bold set
                         ' is chosen. LenB - Length counts double-byte characters, which advance 32
                         ' px; single-byte ones advance 14. Example: one kanji and one letter give
                         ' 3 - 2 = 1, so i grows by 32 + 14 = 46.
                         st = st.Remove(0, 1) & "   "
                         Dim ti As Integer = st.IndexOf("£")
-                        Dim naka As String = Left(st, ti)
+                        Dim naka As String = Strings.Left(st, ti)
                         Dim hajime As String = ""
                         For k = 1 To naka.Length + 2
                             hajime += " "
@@ -295,30 +295,30 @@ Public Class Form7
                             j = j + (LenB(naka) - naka.Length) + (naka.Length - (LenB(naka) - naka.Length)) / 2
                         End If
 
-                    ElseIf Left(st, 1) = "Æ" Then
+                    ElseIf Strings.Left(st, 1) = "Æ" Then
                         g.DrawString("+", fonttype1, Brushes.Black, xx + i + 3, yy - 2)
                         g.DrawString("-", fonttype1, Brushes.Black, xx + i + 3, yy + 8)
                         i = i + 17
                         j = j + 1
-                    ElseIf Left(st, 1) = "^" Then
+                    ElseIf Strings.Left(st, 1) = "^" Then
                         g.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy)
                         i = i + 12
                         j = j + 1
-                    ElseIf Left(st, 1) = "Ò" Then
+                    ElseIf Strings.Left(st, 1) = "Ò" Then
                         g.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                         i = i + 12
                         j = j + 1
-                    ElseIf Left(st, 1) = "Ó" Then
+                    ElseIf Strings.Left(st, 1) = "Ó" Then
                         g.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                         i = i + 12
                         j = j + 1
-                    ElseIf Left(st, 1) = "#" Then
+                    ElseIf Strings.Left(st, 1) = "#" Then
                         st = st.Remove(0, 1) & "  "
                         Dim ti As Integer = st.IndexOf("/")
-                        Dim n1 As String = Left(st, ti)
+                        Dim n1 As String = Strings.Left(st, ti)
                         st = st.Remove(0, ti + 1) & "                   　  "
                         ti = st.IndexOf("#")
-                        Dim n2 As String = Left(st, ti)
+                        Dim n2 As String = Strings.Left(st, ti)
                         st = st.Remove(0, ti) & "                    　 "
                         i = i + 2
                         ' A numerator "0" prints just 0, and a denominator "1" prints n1 inline,
@@ -487,12 +487,12 @@ Public Class Form7
                         ' Other characters advance 14 px and count 1 unit if single-byte, or 28 px
                         ' and 2 units if double-byte. The exception is °, which is double-byte in
                         ' Shift_JIS but narrow, so it advances 12 px.
-                        g.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + i, yy)
-                        If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                        g.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + i, yy)
+                        If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                             i = i + 14
                             j = j + 1
                         Else
-                            If Left(st, 1) = "°" Then
+                            If Strings.Left(st, 1) = "°" Then
                                 i = i + 12
                             Else
                                 i = i + 28
@@ -535,47 +535,47 @@ Public Class Form7
         Dim i As Integer = 0
         Dim j As Integer = 0
         For jj = 1 To st.Length
-            If Left(st, 1) >= "a" And Left(st, jj) <= "z" Then
-                g3.DrawString(Left(st, 1), fonttype3, Brushes.Black, xx + i, yy - 6 + 2)
-                If Left(st, 1) = "m" Or Left(st, 1) = "w" Then
+            If Strings.Left(st, 1) >= "a" And Strings.Left(st, jj) <= "z" Then
+                g3.DrawString(Strings.Left(st, 1), fonttype3, Brushes.Black, xx + i, yy - 6 + 2)
+                If Strings.Left(st, 1) = "m" Or Strings.Left(st, 1) = "w" Then
                     i = i + 22
                 Else
                     i = i + 15
                 End If
                 j = j + 1
-            ElseIf Left(st, 1) = "~" Then
+            ElseIf Strings.Left(st, 1) = "~" Then
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy)
                 i = i + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "Í" Then
+            ElseIf Strings.Left(st, 1) = "Í" Then
                 gp.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gp.DrawString("(", fonttype1, Brushes.Black, -7, 0)
                 g3.DrawImage(pi, xx + i + 5, yy - 12, 50, 200)
                 i = i + 14 - 3
                 j = j + 1
 
-            ElseIf Left(st, 1) = "Ì" Then
+            ElseIf Strings.Left(st, 1) = "Ì" Then
                 gp.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gp.DrawString(")", fonttype1, Brushes.Black, -4, 0)
                 g3.DrawImage(pi, xx + i + 3, yy - 12, 50, 200)
                 i = i + 14 - 5 + 3
                 j = j + 1
-            ElseIf Left(st, 1) = "Ú" Then
+            ElseIf Strings.Left(st, 1) = "Ú" Then
                 gp.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gp.DrawString("{", fonttype1, Brushes.Black, -7, 0)
                 g3.DrawImage(pi, xx + i + 5, yy - 12, 50, 200)
                 i = i + 14 - 3
                 j = j + 1
-            ElseIf Left(st, 1) = "Ù" Then
+            ElseIf Strings.Left(st, 1) = "Ù" Then
                 gp.FillRectangle(Brushes.White, 0, 0, 50, 100)
                 gp.DrawString("}", fonttype1, Brushes.Black, -4, 0)
                 g3.DrawImage(pi, xx + i + 3, yy - 12, 50, 200)
                 i = i + 14 - 5 + 3
                 j = j + 1
-            ElseIf Left(st, 1) = "&" Then
+            ElseIf Strings.Left(st, 1) = "&" Then
                 st = st.Remove(0, 1) & "   "
                 Dim ti As Integer = st.IndexOf("&")
-                Dim naka As String = Left(st, ti)
+                Dim naka As String = Strings.Left(st, ti)
                 Dim hajime As String = ""
                 For k = 1 To naka.Length + 2
                     hajime += " "
@@ -587,10 +587,10 @@ Public Class Form7
                 j = j + naka.Length + 1
                 g3.DrawLine(pen1b, xx + i - naka.Length * 16, yy + 1, xx + i, yy + 1)
 
-            ElseIf Left(st, 1) = "@" Then
+            ElseIf Strings.Left(st, 1) = "@" Then
                 st = st.Remove(0, 1) & "   "
                 Dim ti As Integer = st.IndexOf("@")
-                Dim naka As String = Left(st, ti)
+                Dim naka As String = Strings.Left(st, ti)
                 Dim hajime As String = ""
                 For k = 1 To naka.Length + 2
                     hajime += " "
@@ -599,10 +599,10 @@ Public Class Form7
                 g3.DrawString(naka, fonttype1, Brushes.Black, xx + i + 3, yy)
                 i = i + naka.Length * 16
                 j = j + naka.Length
-            ElseIf Left(st, 1) = "¢" Then
+            ElseIf Strings.Left(st, 1) = "¢" Then
                 st = st.Remove(0, 1) & "   "
                 Dim ti As Integer = st.IndexOf("¢")
-                Dim naka As String = Left(st, ti)
+                Dim naka As String = Strings.Left(st, ti)
                 Dim hajime As String = ""
                 For k = 1 To naka.Length + 2
                     hajime += " "
@@ -612,30 +612,30 @@ Public Class Form7
                 i = i + naka.Length * 16
                 j = j + naka.Length
                 g3.DrawArc(pen1b, i - naka.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
-            ElseIf Left(st, 1) = "Æ" Then
+            ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fonttype1, Brushes.Black, xx + i + 3, yy - 2)
                 g3.DrawString("-", fonttype1, Brushes.Black, xx + i + 3, yy + 8)
                 i = i + 17
                 j = j + 1
-            ElseIf Left(st, 1) = "^" Then
+            ElseIf Strings.Left(st, 1) = "^" Then
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy)
                 i = i + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "Ò" Then
+            ElseIf Strings.Left(st, 1) = "Ò" Then
                 g3.DrawString("2", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "Ó" Then
+            ElseIf Strings.Left(st, 1) = "Ó" Then
                 g3.DrawString("3", fonttype2, Brushes.Black, xx + i + 3, yy - 12)
                 i = i + 12
                 j = j + 1
-            ElseIf Left(st, 1) = "#" Then
+            ElseIf Strings.Left(st, 1) = "#" Then
                 st = st.Remove(0, 1) & "  "
                 Dim ti As Integer = st.IndexOf("/")
-                Dim n1 As String = Left(st, ti)
+                Dim n1 As String = Strings.Left(st, ti)
                 st = st.Remove(0, ti + 1) & "                   　  "
                 ti = st.IndexOf("#")
-                Dim n2 As String = Left(st, ti)
+                Dim n2 As String = Strings.Left(st, ti)
                 st = st.Remove(0, ti) & "                    　 "
                 i = i + 2
                 If n1 = "0" Then
@@ -755,12 +755,12 @@ Public Class Form7
                 End If
 
             Else
-                g3.DrawString(Left(st, 1), fonttype1, Brushes.Black, xx + i, yy)
-                If Left(st, 1).Length = LenB(Left(st, 1)) Then
+                g3.DrawString(Strings.Left(st, 1), fonttype1, Brushes.Black, xx + i, yy)
+                If Strings.Left(st, 1).Length = LenB(Strings.Left(st, 1)) Then
                     i = i + 14
                     j = j + 1
                 Else
-                    If Left(st, 1) = "°" Then
+                    If Strings.Left(st, 1) = "°" Then
                         i = i + 12
                     Else
                         i = i + 28
