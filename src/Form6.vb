@@ -816,8 +816,8 @@ Public Class Form6
     ''' </summary>
     Private Sub Form6_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' The fonttype fields must be set before any gyou2 call, because gyou2 draws with them.
-        ' Form11's RadioButton1 selects the bold set.
-        If Form11.RadioButton1.Checked Then
+        ' Form5's RadioButton1 selects the bold set, as for Form7.
+        If Form5.RadioButton1.Checked Then
             fonttype1 = fntb
             fonttype2 = fnttb
             fonttype3 = fntccb
