@@ -55,7 +55,7 @@ Public Class InsatsuTests
             Dim f5 = Mado("Form5")
             f5.Show()
             Oshi(f5, "Button1")
-            Dim pdfs = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+            Dim pdfs = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
             For Each sheet In {"Form13", "Form6", "Form7"}
                 Dim before = If(IO.Directory.Exists(pdfs), IO.Directory.GetFiles(pdfs).Length, 0)
                 Dim seen = Kotaeru(Sub() Oshi(Mado(sheet), "Button1"))
