@@ -481,6 +481,8 @@ Public Class Form101
             ' of their text.
             st = st.Remove(0, 1)
         Next
+        gt.Dispose()
+        imgt.Dispose()
 
     End Sub
 
@@ -746,6 +748,8 @@ Public Class Form101
             End If
             st = st.Remove(0, 1)
         Next
+        g.Dispose()
+        img.Dispose()
 
     End Sub
     ' 角度　x1 x2 x3 x座標   y1 y2 y3 y座標   sen=0弧なし　1～4=弧の線の太さ　5～7=二重の弧
