@@ -262,7 +262,7 @@ Public Class Form105
                 len = len + syati1.Length * 16
                 len2 = len2 + syati1.Length
 
-                g.DrawArc(pen1b, len - (syati1.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + len - (syati1.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
 
                 '√の後、２行になる時の処理
             ElseIf Strings.Left(st, 1) = "Æ" Then
@@ -396,7 +396,7 @@ Public Class Form105
                             g.DrawString("2", fntt, Brushes.Black, xx2 + 4, yy - 12)
                             xx2 = xx2 + 10
                         ElseIf syati1.Substring(y, 1) >= "a" And syati1.Substring(y, 1) <= "z" Then
-                            g.DrawString(syati1.Substring(y, 1), fntcc, Brushes.Black, xx2, yy - 12 - 5)
+                            g.DrawString(syati1.Substring(y, 1), fntcc, Brushes.Black, xx2, yy - 12 - 5 + 2)
                             xx2 = xx2 + 14
                         Else
                             g.DrawString(syati1.Substring(y, 1), fnt, Brushes.Black, xx2, yy - 12)
@@ -477,6 +477,8 @@ Public Class Form105
             ' removed here is its closing marker.
             st = st.Remove(0, 1)
         Next
+        gbox1.Dispose()
+        box1.Dispose()
     End Sub
     ''' <summary>
     ''' Same layout and wrapping rules as gyou2, but draws on g3 (the 300 x 600 img3) instead of g.
@@ -603,7 +605,7 @@ Public Class Form105
                 len = len + syati1.Length * 16
                 len2 = len2 + syati1.Length
 
-                g3.DrawArc(pen1b, len - (syati1.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + len - (syati1.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
 
                 '√の後、２行になる時の処理
             ElseIf Strings.Left(st, 1) = "Æ" Then
@@ -788,6 +790,8 @@ Public Class Form105
             End If
             st = st.Remove(0, 1)
         Next
+        gbox1.Dispose()
+        box1.Dispose()
     End Sub
 
 
