@@ -317,7 +317,7 @@ Public Class Form11
                                                             g.DrawString(zanho, fnt, Brushes.Black, xx + hou + 3, yy)
                                                             hou = hou + zanho.Length * 16
                                                             kaz = kaz + zanho.Length
-                                                            g.DrawArc(pen1b, hou - zanho.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                            g.DrawArc(pen1b, xx + hou - zanho.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                                         Else
                                                             ' Italic name up to the next "£". Its width depends
                                                             ' on how many of its characters are double-byte.
@@ -465,7 +465,7 @@ Public Class Form11
                                                                                                     End If
 
                                                                                                 Next
-                                                                                                If zanho.IndexOf("√") > 0 Then
+                                                                                                If zanho.IndexOf("√") >= 0 Then
                                                                                                     g.DrawLine(pen1b, kai + zzz, yy - 11, kai + zzz + 15 * kos - 7, yy - 11)
                                                                                                 End If
                                                                                                 ' The denominator sits 23 pixels below the
@@ -669,6 +669,8 @@ Public Class Form11
             st = st.Remove(0, 1)
         Next
 
+        bbw.Dispose()
+        aaw.Dispose()
     End Sub
 
     ''' <summary>
@@ -845,7 +847,7 @@ Public Class Form11
                                                                                     xk2 = 0
                                                                                     For k2 = 0 To zanho.Length - 1
                                                                                         If zanho.Substring(k2, 1) = "√" Then
-                                                                                            g3.DrawString("√", fnt, Brushes.Black, rx2, yy - 12)
+                                                                                            g3.DrawString("√", fnt, Brushes.Black, rx2 + zzz, yy - 12)
                                                                                             xk = rx2 + 15 + 5
                                                                                             rx2 = rx2 + 15 + 2
                                                                                             keiha2 = 6
@@ -1300,12 +1302,12 @@ Public Class Form11
         Dim cyy As Integer = 325
         Dim rr As Integer = 200
         Dim kaku(3), ax(3), ay(3) As Integer
-        ' kaku(1) and kaku(2) are fixed. The loop only redraws kaku(3), which must be more than 30
-        ' degrees from each of its neighbours.
-        kaku(1) = rnd.Next(300, 359)
-
-        kaku(2) = rnd.Next(180, 240)
+        ' The loop redraws all three until kaku(3) is more than 30 degrees from each of its
+        ' neighbours.
         Do
+            kaku(1) = rnd.Next(300, 359)
+
+            kaku(2) = rnd.Next(180, 240)
             kaku(3) = rnd.Next(240, 300)
         Loop Until kaku(1) - kaku(3) > 30 And kaku(3) - kaku(2) > 30
 
