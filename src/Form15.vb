@@ -208,7 +208,7 @@ Public Class Form15
                 g.DrawString(kana, fnt, Brushes.Black, xx + iti + 3, yy)
                 iti = iti + kana.Length * 16
                 moji = moji + kana.Length
-                g.DrawArc(pen1b, iti - kana.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + iti - kana.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Æ" Then '±
                 ' The ± sign is a + with a - drawn 10 px below it.
                 g.DrawString("+", fnt, Brushes.Black, xx + iti + 3, yy - 2)
@@ -336,7 +336,7 @@ Public Class Form15
                             me1 = me1 + 10
                         Else
                             If qyy.Substring(i, 1) >= "a" And qyy.Substring(i, 1) <= "z" Then
-                                g.DrawString(qyy.Substring(i, 1), fntcc, Brushes.Black, me1, yy - 12 - 5)
+                                g.DrawString(qyy.Substring(i, 1), fntcc, Brushes.Black, me1, yy - 12 - 5 + 2)
                             Else
                                 g.DrawString(qyy.Substring(i, 1), fnt, Brushes.Black, me1, yy - 12)
                             End If
@@ -511,7 +511,7 @@ Public Class Form15
                 g3.DrawString(kana, fnt, Brushes.Black, xx + iti + 3, yy)
                 iti = iti + kana.Length * 16
                 moji = moji + kana.Length
-                g3.DrawArc(pen1b, iti - kana.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + iti - kana.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Æ" Then '±
                 g3.DrawString("+", fnt, Brushes.Black, xx + iti + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + iti + 3, yy + 8)
@@ -829,8 +829,8 @@ Public Class Form15
     End Sub
     ''' <summary>
     ''' Returns a 21-slot array; slot 0 is unused. Slots 1–6 hold problem texts, 7–12 answers, 13–18
-    ''' the itist values, 19 kanst and 20 the figure. A key other than A1–A6 returns empty strings,
-    ''' zeros, an empty kanst and whatever pic already holds.
+    ''' the itist values, 19 kanst and 20 the figure. A key other than A1–A6, in either case, returns
+    ''' empty strings, zeros, an empty kanst and whatever pic already holds.
     ''' </summary>
     Public Function kensaku(ByVal st As String) As Object()
         Dim moniti(6) As Integer
@@ -845,7 +845,7 @@ Public Class Form15
         Next
         kanst = ""
 
-        Select Case st
+        Select Case UCase(st)
             Case "A1"
                 ' Each Monq call overwrites monst, mkota, itist and pic on the default Form11
                 ' instance. The results are therefore read out before the next call.
