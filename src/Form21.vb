@@ -296,7 +296,7 @@ Public Class Form21
                 g.DrawString(buf3, fnt, Brushes.Black, xx + basex + 3, yy)
                 basex = basex + buf3.Length * 16
                 suu = suu + buf3.Length
-                g.DrawArc(pen1b, basex - buf3.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + basex - buf3.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
 
             ElseIf Strings.Left(st, 1) = "£" Then
                 st = st.Remove(0, 1)
@@ -414,7 +414,7 @@ Public Class Form21
                                     End If
                                 End If
                             Next
-                            If str1.IndexOf("√") > 0 Then
+                            If str1.IndexOf("√") >= 0 Then
                                 g.DrawLine(pen1b, itiuwa + saisyo, yy - 11, itiuwa + saisyo + 15 * nagasa - 7, yy - 11)
                             End If
                             For i3 = 0 To str2.Length - 1
@@ -579,6 +579,8 @@ Public Class Form21
             st = st.Remove(0, 1)
         Next
 
+        gck.Dispose()
+        bmpk.Dispose()
     End Sub
     ''' <summary>
     ''' Follows the same layout rules as gyou2 but draws on g3, the answer panel. It has no "Þ"/"Ý"
@@ -600,6 +602,7 @@ Public Class Form21
         Dim ken4, ken5 As Integer
         Dim kti, hki, mae, usiro, nagasa As Integer
         Dim str1, str2 As String
+        Dim itiuwa As Integer
         Dim bmpk As New Bitmap(50, 100)
         Dim gck As Graphics = Graphics.FromImage(bmpk)
         gyoukan = 40
@@ -695,7 +698,7 @@ Public Class Form21
                 g3.DrawString(buf3, fnt, Brushes.Black, xx + basex + 3, yy)
                 basex = basex + buf3.Length * 16
                 suu = suu + buf3.Length
-                g3.DrawArc(pen1b, basex - buf3.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + basex - buf3.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
 
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + basex + 3, yy - 2)
@@ -748,11 +751,13 @@ Public Class Form21
                             ken4 = 0
                             For i2 = 0 To str1.Length - 1
                                 If str1.Substring(i2, 1) = "√" Then
-                                    g3.DrawString("√", fnt, Brushes.Black, saiyuk, yy - 12)
+                                    g3.DrawString("√", fnt, Brushes.Black, saiyuk + saisyo, yy - 12)
                                     ken2 = saiyuk + 15 + 5
                                     saiyuk = saiyuk + 15 + 2
                                     ken1 = 6
                                     ken5 = 2
+                                    itiuwa = saiyuk
+                                    nagasa = str1.Length - str1.IndexOf("√")
                                 Else
                                     If str1.Substring(i2, 1) = "Æ" Then
                                         g3.DrawString("+", fnt, Brushes.Black, saiyuk + saisyo, yy - 14)
@@ -778,6 +783,9 @@ Public Class Form21
                                     End If
                                 End If
                             Next
+                            If str1.IndexOf("√") >= 0 Then
+                                g3.DrawLine(pen1b, itiuwa + saisyo, yy - 11, itiuwa + saisyo + 15 * nagasa - 7, yy - 11)
+                            End If
 
                             For i3 = 0 To str2.Length - 1
                                 If str2.Substring(i3, 1) >= "a" And str2.Substring(i3, 1) <= "z" Then
