@@ -224,7 +224,7 @@ Public Class Form25
 
                 gyoucounta = gyoucounta + fuga.Length * 16
                 gyoucount = gyoucount + fuga.Length
-                g.DrawArc(pen1b, gyoucounta - fuga.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + gyoucounta - fuga.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then 'sy111
                 g.DrawString("+", fnt, Brushes.Black, xx + gyoucounta + 3, yy - 2)
                 g.DrawString("-", fnt, Brushes.Black, xx + gyoucounta + 3, yy + 8)
@@ -427,6 +427,8 @@ Public Class Form25
             ' the front.
             st = st.Remove(0, 1)
         Next
+        gk.Dispose()
+        imgk.Dispose()
     End Sub
 
     ''' <summary>
@@ -526,7 +528,7 @@ Public Class Form25
 
                 gyoucounta = gyoucounta + fuga.Length * 16
                 gyoucount = gyoucount + fuga.Length
-                g3.DrawArc(pen1b, gyoucounta - fuga.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + gyoucounta - fuga.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then 'sy111
                 g3.DrawString("+", fnt, Brushes.Black, xx + gyoucounta + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + gyoucounta + 3, yy + 8)
@@ -700,6 +702,8 @@ Public Class Form25
             End If
             st = st.Remove(0, 1)
         Next
+        g.Dispose()
+        img.Dispose()
     End Sub
 
     ''' <summary>
@@ -878,7 +882,7 @@ Public Class Form25
         yobi = ""
 
         ' yobi is a fixed string per type code and ends up in za(slot) through mon1.
-        Select Case st
+        Select Case UCase(st)
             Case "A1"
                 Form11.Monq11()
                 For akj = 1 To 6
