@@ -296,7 +296,7 @@ Public Class Form31
                                                                 st = Microsoft.VisualBasic.Right(st, st.Length - kk) + ms
                                                                 g.DrawString(tb1, fnti, Brushes.Black, xx + n0 + 3, yy)
                                                                 If tb1.Length = LenB(tb1) Then
-                                                                    n0 = n0 + tb1.Length * 32
+                                                                    n0 = n0 + tb1.Length * 14
                                                                     i = i + tb1.Length
                                                                 Else
                                                                     n0 = n0 + (LenB(tb1) - tb1.Length) * 32 + (tb1.Length - (LenB(tb1) - tb1.Length)) * 14
@@ -407,7 +407,7 @@ Public Class Form31
                                                                                                         End If
                                                                                                     End If
                                                                                                 Next
-                                                                                                If tb1.IndexOf("√") > 0 Then
+                                                                                                If tb1.IndexOf("√") >= 0 Then
                                                                                                     g.DrawLine(pen1b, wr + p, yy - 11, wr + p + 15 * wl - 7, yy - 11)
                                                                                                 End If
 
@@ -612,6 +612,8 @@ Public Class Form31
             End If
             st = st.Remove(0, 1)
         Next
+        g4.Dispose()
+        img4.Dispose()
     End Sub
 
 
@@ -951,6 +953,8 @@ Public Class Form31
 
             st = st.Remove(0, 1)
         Next
+        g4.Dispose()
+        img4.Dispose()
     End Sub
 #Region "角度錯綜"
 
