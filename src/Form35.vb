@@ -272,7 +272,7 @@ Public Class Form35
                                                 g.DrawString(tmp1, fnt, Brushes.Black, CSng(xx + now + 3), CSng(yy))
                                                 now = now + (tmp1.Length * 16)
                                                 nowl = nowl + tmp1.Length
-                                                g.DrawArc(pen1b, (now - (tmp1.Length * 8)) - 8, yy - 2, 24, 10, 185, 170)
+                                                g.DrawArc(pen1b, xx + (now - (tmp1.Length * 8)) - 8, yy - 2, 24, 10, 185, 170)
 
                                             Else '指数¢
 
@@ -355,7 +355,7 @@ Public Class Form35
                                                                                 ' bar lies between them at 25 + yy - 12 = yy + 13.
                                                                                 For j As Integer = 0 To (tmp1.Length - 1)
                                                                                     If tmp1.Substring(j, 1) = "√" Then '分子が√を含む場合
-                                                                                        g.DrawString("√", fnt, Brushes.Black, CSng(xxx), CSng(yy - 12))
+                                                                                        g.DrawString("√", fnt, Brushes.Black, CSng(xxx + xx1), CSng(yy - 12))
                                                                                         xxx2 = xxx + 15 + 5
                                                                                         xxx = xxx + 15 + 2
                                                                                         ' xxx3 = 6 marks that the numerator holds a root,
@@ -396,6 +396,14 @@ Public Class Form35
                                                                                     End If
 
                                                                                 Next
+                                                                                If xxx3 = 6 Then
+                                                                                    xx2 = xxx + xx1 + 5
+                                                                                    If xx2 > xxy + xx1 And xxy > 0 Then
+                                                                                        g.DrawLine(pen1b, xxx2 + xx1, yy - 11, xxy + xx1, yy - 11) 'line
+                                                                                    Else
+                                                                                        g.DrawLine(pen1b, xxx2 + xx1, yy - 11, xx2, yy - 11) 'line
+                                                                                    End If
+                                                                                End If
                                                                                 For k As Integer = 0 To (tmp2.Length - 1)
                                                                                     If tmp2.Substring(k, 1) >= "a" And tmp2.Substring(k, 1) <= "z" Then  '半角英文字
                                                                                         g.DrawString(tmp2.Substring(k, 1), fntcc, Brushes.Black, CSng(xx + now + 5 + (15 * k)), CSng(23 + yy - 12 - 5 + 2))
@@ -441,7 +449,7 @@ Public Class Form35
                                                                                             Else
 
                                                                                                 If tmp1.Substring(j, 1) >= "a" And tmp1.Substring(j, 1) <= "z" Then   '半角英文字
-                                                                                                    g.DrawString(tmp1.Substring(j, 1), fntcc, Brushes.Black, CSng(xxx), CSng(yy - 12 - 5))
+                                                                                                    g.DrawString(tmp1.Substring(j, 1), fntcc, Brushes.Black, CSng(xxx), CSng(yy - 12 - 5 + 2))
                                                                                                 Else
                                                                                                     g.DrawString(tmp1.Substring(j, 1), fnt, Brushes.Black, CSng(xxx), CSng(yy - 12))
                                                                                                 End If
@@ -535,7 +543,7 @@ Public Class Form35
             If nowl >= su * 2 Or now > 27 * su Then
                 '行頭移動禁則
                 '。，、,｡以外
-                If Mid(st, 2, 1) = "。" Or Mid(st, 2, 1) = "，" Or Mid(st, 2, 1) = "," Or Mid(st, 2, 1) = "｡" Then
+                If Mid(st, 2, 1) = "。" Or Mid(st, 2, 1) = "，" Or Mid(st, 2, 1) = "、" Or Mid(st, 2, 1) = "," Or Mid(st, 2, 1) = "｡" Then
                     g.DrawString(Mid(st, 2, 1), fnt, Brushes.Black, CSng(xx + now), CSng(yy))
                     st = st + " "
                     st = st.Remove(0, 1)
@@ -551,6 +559,8 @@ Public Class Form35
             End If
             st = st.Remove(0, 1)
         Next
+        grf.Dispose()
+        bmp.Dispose()
 
 
         Exit Sub
@@ -685,7 +695,7 @@ Public Class Form35
                                                 g3.DrawString(tmp1, fnt, Brushes.Black, CSng(xx + now + 3), CSng(yy))
                                                 now = now + (tmp1.Length * 16)
                                                 nowl = nowl + tmp1.Length
-                                                g3.DrawArc(pen1b, (now - (tmp1.Length * 8)) - 8, yy - 2, 24, 10, 185, 170)
+                                                g3.DrawArc(pen1b, xx + (now - (tmp1.Length * 8)) - 8, yy - 2, 24, 10, 185, 170)
 
                                             Else '指数¢
 
@@ -750,7 +760,7 @@ Public Class Form35
                                                                                 xxy = 0
                                                                                 For j As Integer = 0 To (tmp1.Length - 1)
                                                                                     If tmp1.Substring(j, 1) = "√" Then '分子が√を含む場合
-                                                                                        g3.DrawString("√", fnt, Brushes.Black, CSng(xxx), CSng(yy - 12))
+                                                                                        g3.DrawString("√", fnt, Brushes.Black, CSng(xxx + xx1), CSng(yy - 12))
                                                                                         xxx2 = xxx + 15 + 5
                                                                                         xxx = xxx + 15 + 2
                                                                                         xxx3 = 6
@@ -783,6 +793,14 @@ Public Class Form35
                                                                                     End If
 
                                                                                 Next
+                                                                                If xxx3 = 6 Then
+                                                                                    xx2 = xxx + xx1 + 5
+                                                                                    If xx2 > xxy + xx1 And xxy > 0 Then
+                                                                                        g3.DrawLine(pen1b, xxx2 + xx1, yy - 11, xxy + xx1, yy - 11) 'line
+                                                                                    Else
+                                                                                        g3.DrawLine(pen1b, xxx2 + xx1, yy - 11, xx2, yy - 11) 'line
+                                                                                    End If
+                                                                                End If
                                                                                 For k As Integer = 0 To (tmp2.Length - 1)
                                                                                     If tmp2.Substring(k, 1) >= "a" And tmp2.Substring(k, 1) <= "z" Then  '半角英文字
                                                                                         g3.DrawString(tmp2.Substring(k, 1), fntcc, Brushes.Black, CSng(xx + now + 5 + (15 * k)), CSng(23 + yy - 12 - 5 + 2))
@@ -897,7 +915,7 @@ Public Class Form35
             If nowl >= su * 2 Or now > 27 * su Then
                 '行頭移動禁則
                 '。，、,｡以外
-                If Mid(st, 2, 1) = "。" Or Mid(st, 2, 1) = "，" Or Mid(st, 2, 1) = "," Or Mid(st, 2, 1) = "｡" Then
+                If Mid(st, 2, 1) = "。" Or Mid(st, 2, 1) = "，" Or Mid(st, 2, 1) = "、" Or Mid(st, 2, 1) = "," Or Mid(st, 2, 1) = "｡" Then
                     g3.DrawString(Mid(st, 2, 1), fnt, Brushes.Black, CSng(xx + now), CSng(yy))
                     st = st + " "
                     st = st.Remove(0, 1)
@@ -911,6 +929,8 @@ Public Class Form35
             End If
             st = st.Remove(0, 1)
         Next
+        grf.Dispose()
+        bmp.Dispose()
 
 
         Exit Sub
@@ -1103,7 +1123,7 @@ Public Class Form35
             moni(x) = 0
         Next
         kot = ""
-        Select Case st
+        Select Case UCase(st)
             Case "A1"
                 ' The generator must run before its monst, mkota, itist and pic are read, because
                 ' those hold only the results of the latest call.
