@@ -120,6 +120,8 @@ Public Class Form41
         ga.FillRectangle(Brushes.White, 0, 0, 30, 60)
         ga.DrawString("{", fntc, Brushes.Black, 0, 0)
         g3.DrawImage(imga, xx - 10, yy - 13, 30, bai)
+        ga.Dispose()
+        imga.Dispose()
     End Sub
     ''' <summary>
     ''' Does the same as kakko, but on g (img).
@@ -253,7 +255,7 @@ Public Class Form41
                 g.DrawString(hankan, fnt, Brushes.Black, xx + hiti + 3, yy)
                 hiti += hankan.Length * 16
                 moziban += hankan.Length
-                g.DrawArc(pen1b, hiti - hankan.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + hiti - hankan.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "£" Then
                 st = st.Remove(0, 1) + "   "
                 mojiban = st.IndexOf("£")
@@ -361,7 +363,7 @@ Public Class Form41
                             End If
                         End If
                     Next
-                    If bun1.IndexOf("√") > 0 Then
+                    If bun1.IndexOf("√") >= 0 Then
                         g.DrawLine(pen1b, rutox + sara, yy - 11, rutox + sara + 15 * rutonaga - 7, yy - 11)
                     End If
 
@@ -507,6 +509,8 @@ Public Class Form41
             st = st.Remove(0, 1)
 
         Next
+        ga.Dispose()
+        imga.Dispose()
     End Sub
     ''' <summary>
     ''' Uses the same layout rules as gyou2 but draws on g3, the answer panel img3. "Þ", "Ý", ß and
@@ -662,7 +666,7 @@ Public Class Form41
                     saku4 = 0
                     For j = 0 To bun1.Length - 1
                         If bun1.Substring(j, 1) = "√" Then
-                            g3.DrawString("√", fnt, Brushes.Black, xx2, yy - 12)
+                            g3.DrawString("√", fnt, Brushes.Black, xx2 + sara, yy - 12)
                             saku2 = xx2 + 15 + 5
                             xx2 = xx2 + 15 + 2
                             saku1 = 6
@@ -687,6 +691,14 @@ Public Class Form41
                             End If
                         End If
                     Next
+                    If saku1 = 6 Then
+                        saku3 = xx2 + 5
+                        If saku3 > saku4 And saku4 > 0 Then
+                            g3.DrawLine(pen1b, saku2 + sara, yy - 11, saku4 + sara, yy - 11)
+                        Else
+                            g3.DrawLine(pen1b, saku2 + sara, yy - 11, saku3 + sara, yy - 11)
+                        End If
+                    End If
 
 
                     For j = 0 To bun2.Length - 1
