@@ -246,7 +246,7 @@ Public Class Form45
                                                 g.DrawString(dai, fnt, Brushes.Black, xx + xx1 + 3, yy)
                                                 xx1 = xx1 + dai.Length * 16
                                                 yy2 = yy2 + dai.Length
-                                                g.DrawArc(pen1b, xx1 - dai.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                g.DrawArc(pen1b, xx + xx1 - dai.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                                 'アンダーライン２
                                             Else
                                                 If Microsoft.VisualBasic.Left(st, 1) = "Æ" Then
@@ -403,7 +403,7 @@ Public Class Form45
                                                                                 xlong1 = xlong1 + 10
                                                                             Else
                                                                                 If dai1.Substring(j, 1) >= "a" And dai1.Substring(j, 1) <= "z" Then
-                                                                                    g.DrawString(dai1.Substring(j, 1), fntcc, Brushes.Black, xlong1, yy - 12 - 5)
+                                                                                    g.DrawString(dai1.Substring(j, 1), fntcc, Brushes.Black, xlong1, yy - 12 - 5 + 2)
                                                                                 Else
                                                                                     g.DrawString(dai1.Substring(j, 1), fnt, Brushes.Black, xlong1, yy - 12)
                                                                                 End If
@@ -514,6 +514,8 @@ Public Class Form45
 
             st = st.Remove(0, 1)
         Next
+        gAll.Dispose()
+        bmpAll.Dispose()
     End Sub
     ''' <summary>
     ''' Same renderer as gyou2, but it draws on g3 (the 300x600 img3). It repeats gyou2's markers
@@ -616,7 +618,7 @@ Public Class Form45
                                                 g3.DrawString(dai, fnt, Brushes.Black, xx + xx1 + 3, yy)
                                                 xx1 = xx1 + dai.Length * 16
                                                 yy2 = yy2 + dai.Length
-                                                g3.DrawArc(pen1b, xx1 - dai.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                g3.DrawArc(pen1b, xx + xx1 - dai.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                                 'アンダーライン２
                                             Else
                                                 If Microsoft.VisualBasic.Left(st, 1) = "Æ" Then
@@ -830,6 +832,8 @@ Public Class Form45
 
             st = st.Remove(0, 1)
         Next
+        gAll.Dispose()
+        bmpAll.Dispose()
     End Sub
 
     ''' <summary>
