@@ -285,7 +285,7 @@ Public Class Form5
                 durx = durx + a.Length * 16
                 cnt = cnt + (a.Length)
 
-                g.DrawArc(pen1b, durx - a.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + durx - a.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Æ" Then
                 ' The minus sits 10 px below the plus so the two stack; advance 17 px, one unit.
                 g.DrawString("+", fnt, Brushes.Black, xx + durx + 3, yy - 2)
@@ -489,6 +489,8 @@ Public Class Form5
             End If
             st = st.Remove(0, 1)
         Next
+        gt.Dispose()
+        imgrt.Dispose()
     End Sub
 
     ''' <summary>
@@ -612,7 +614,7 @@ Public Class Form5
                 durx = durx + a.Length * 16
                 cnt = cnt + (a.Length)
 
-                g3.DrawArc(pen1b, durx - a.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + durx - a.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + durx + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + durx + 3, yy + 8)
@@ -783,6 +785,8 @@ Public Class Form5
             End If
             st = st.Remove(0, 1)
         Next
+        gt.Dispose()
+        imgrt.Dispose()
     End Sub
 
 
