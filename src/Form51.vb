@@ -266,7 +266,7 @@ Public Class Form51
                 g.DrawString(g1, fnt, Brushes.Black, xx + x + 3, yy)
                 x = x + g1.Length * 16
                 x1 = x1 + g1.Length
-                g.DrawArc(pen1b, x - g1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + x - g1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "£" Then  '££ 全角かっこ付き意味　K（カーブＫ）
                 st = st.Remove(0, 1) & "   "
                 i = st.IndexOf("£")
@@ -363,7 +363,7 @@ Public Class Form51
                                 If main.Substring(y, 1) = "+" Or main.Substring(y, 1) = "-" Then j4 = j + 5 - 14
                             End If
                         Next
-                        If main.IndexOf("√") > 0 Then
+                        If main.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, x5 + d1, yy - 11, x5 + d1 + 15 * x6 - 7, yy - 11)
                         End If
                         For i1 = 0 To sub0.Length - 1
@@ -501,6 +501,8 @@ Public Class Form51
             End If
             st = st.Remove(0, 1)
         Next
+        cg.Dispose()
+        c.Dispose()
     End Sub
     ''' <summary>
     ''' Same layout rules as gyou2, but draws onto g3, the answer-panel bitmap. It has no
@@ -781,6 +783,8 @@ Public Class Form51
             End If
             st = st.Remove(0, 1)
         Next
+        cg.Dispose()
+        c.Dispose()
     End Sub
     ''' <summary>
     ''' Measures the angle at the vertex (x2,y2) between the rays to (x1,y1) and (x3,y3), and can
