@@ -255,7 +255,7 @@ Public Class Form55
                                                 g.DrawString(bun, fnt, Brushes.Black, xx + i + 3, yy)
                                                 i = i + bun.Length * 16
                                                 k = k + bun.Length
-                                                g.DrawArc(pen1b, i - bun.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                g.DrawArc(pen1b, xx + i - bun.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                             Else
                                                 '
                                                 If Strings.Left(st, 1) = "Æ" Then  'プラマイ
@@ -531,6 +531,9 @@ Public Class Form55
             st = st.Remove(0, 1)
         Next
 
+        g5.Dispose()
+        img5.Dispose()
+
     End Sub
 
 
@@ -640,7 +643,7 @@ Public Class Form55
                                                 g3.DrawString(bun, fnt, Brushes.Black, xx + i + 3, yy)
                                                 i = i + bun.Length * 16
                                                 k = k + bun.Length
-                                                g3.DrawArc(pen1b, i - bun.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                g3.DrawArc(pen1b, xx + i - bun.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                             Else
                                                 '
                                                 If Strings.Left(st, 1) = "Æ" Then  'プラマイ
@@ -1062,7 +1065,7 @@ Public Class Form55
         Next
         myst = ""
         '
-        Select Case st
+        Select Case UCase(st)
             ' A1 reports 3 choices; every other entry reports 1 or 2.
             Case "A1"
                 Form11.Monq11()
