@@ -283,7 +283,7 @@ Public Class Form6
                 st = st.Remove(0, k) + stwork
                 g.DrawString(stbunsi, fnti, Brushes.Black, xx + i + 3, yy)
                 If stbunsi.Length = LenB(stbunsi) Then
-                    i = i + stbunsi.Length * 32
+                    i = i + stbunsi.Length * 14
                     j = j + stbunsi.Length
                 Else
                     i += (LenB(stbunsi) - stbunsi.Length) * 32 + (stbunsi.Length - (LenB(stbunsi) - stbunsi.Length)) * 14
@@ -373,10 +373,10 @@ Public Class Form6
                                 End If
                             End If
                         Next
-                        ' The overline runs 15 px per arg character less 7, and only when √ is not
-                        ' the first character (IndexOf > 0). For 2√3: arg = 3 - 1 = 2, so the line
+                        ' The overline runs 15 px per arg character less 7, whenever the numerator
+                        ' holds a √ (IndexOf >= 0). For 2√3: arg = 3 - 1 = 2, so the line
                         ' is 23 px.
-                        If stbunsi.IndexOf("√") > 0 Then
+                        If stbunsi.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, r + hosei, yy - 11, r + hosei + 15 * arg - 7, yy - 11)
                         End If
                         For chisei = 0 To stbunbo.Length - 1
@@ -522,6 +522,8 @@ Public Class Form6
             End If
             st = st.Remove(0, 1)
         Next
+        g11.Dispose()
+        img11.Dispose()
     End Sub
     ''' <summary>
     ''' Same layout as gyou2, but drawn on g3. It has no Þ, Ý or £ handling, and its denominators
@@ -676,7 +678,7 @@ Public Class Form6
                         n = 0
                         For secho = 0 To stbunsi.Length - 1
                             If stbunsi.Substring(secho, 1) = "√" Then
-                                g3.DrawString("√", fonttype1, Brushes.Black, k, yy - 12)
+                                g3.DrawString("√", fonttype1, Brushes.Black, k + hosei, yy - 12)
                                 m = k + 15 + 5
                                 k = k + 15 + 2
                                 l = 6
