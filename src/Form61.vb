@@ -658,6 +658,8 @@ Public Class Form61
             End If
             st = st.Remove(0, 1)
         Next
+        bg.Dispose()
+        bp.Dispose()
     End Sub
     ''' <summary>
     ''' Uses the same markup and wrapping rules as gyou2, but draws on g3 for the answer panel. It
@@ -999,6 +1001,8 @@ Public Class Form61
             End If
             st = st.Remove(0, 1)
         Next
+        bg.Dispose()
+        bp.Dispose()
     End Sub
     ''' <summary>
     ''' Measures, and optionally draws, the angle at vertex (x2, y2) between the rays to (x1, y1)
