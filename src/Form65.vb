@@ -202,7 +202,7 @@ Public Class Form65
                                                 g.DrawString(st2, fnt, Brushes.Black, xx + ix + 3, yy)
                                                 ix = ix + st2.Length * 16
                                                 ic = ic + st2.Length
-                                                g.DrawArc(pen1b, ix - st2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                g.DrawArc(pen1b, xx + ix - st2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                             Else
                                                 ' "Æ" draws "+" over "-" in one 17 px cell.
                                                 If Strings.Left(st, 1) = "Æ" Then
@@ -336,7 +336,7 @@ Public Class Form65
                                                                                                 ifx = ifx + 10
                                                                                             Else
                                                                                                 If st0.Substring(isu, 1) >= "a" And st0.Substring(isu, 1) <= "z" Then
-                                                                                                    g.DrawString(st0.Substring(isu, 1), fntcc, Brushes.Black, ifx, yy - 12 - 5)
+                                                                                                    g.DrawString(st0.Substring(isu, 1), fntcc, Brushes.Black, ifx, yy - 12 - 5 + 2)
                                                                                                 Else
                                                                                                     g.DrawString(st0.Substring(isu, 1), fnt, Brushes.Black, ifx, yy - 12)
                                                                                                 End If
@@ -433,6 +433,7 @@ Public Class Form65
             End If
             st = st.Remove(0, 1)
         Next
+        g5.Dispose() : img5.Dispose()
     End Sub
     ''' <summary>
     ''' Same markup and wrapping rules as gyou2, but draws onto g3 (the 300x600 img3). Layout
@@ -532,7 +533,7 @@ Public Class Form65
                                                 g3.DrawString(st2, fnt, Brushes.Black, xx + ix + 3, yy)
                                                 ix = ix + st2.Length * 16
                                                 ic = ic + st2.Length
-                                                g3.DrawArc(pen1b, ix - st2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                g3.DrawArc(pen1b, xx + ix - st2.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                             Else
                                                 If Strings.Left(st, 1) = "Æ" Then
                                                     g3.DrawString("+", fnt, Brushes.Black, xx + ix + 3, yy - 2)
@@ -720,6 +721,7 @@ Public Class Form65
             End If
             st = st.Remove(0, 1)
         Next
+        g5.Dispose() : img5.Dispose()
     End Sub
 
 
@@ -875,7 +877,7 @@ Public Class Form65
         zan1 = ""
         ' A code not listed here leaves the texts and answers as "" and itist as 0. The returned
         ' picture is then whatever pic already held.
-        Select Case st
+        Select Case UCase(st)
             Case "A1"
                 Call Form11.Monq11()
                 For ii = 1 To 6
