@@ -300,7 +300,7 @@ Public Class Form71
                                                             b = b + r.Length * 16
                                                             c = c + r.Length
 
-                                                            g.DrawArc(pen1b, b - r.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                            g.DrawArc(pen1b, xx + b - r.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
 
                                                         Else
                                                             If Strings.Left(st, 1) = "£" Then
@@ -433,7 +433,7 @@ Public Class Form71
 
 
                                                                                                 Next
-                                                                                                If p.IndexOf("√") > 0 Then
+                                                                                                If p.IndexOf("√") >= 0 Then
                                                                                                     g.DrawLine(pen1b, ds + h, yy - 11, ds + h + 15 * dd - 7, yy - 11)
                                                                                                 End If
 
@@ -617,6 +617,8 @@ Public Class Form71
             st = st.Remove(0, 1)
 
         Next
+        gb.Dispose()
+        bit.Dispose()
     End Sub
     ''' <summary>
     ''' Same layout as gyou2, but it draws on g3, the answer panel img3, and has no Þ/Ý switches and
@@ -739,7 +741,7 @@ Public Class Form71
                                                     b = b + r.Length * 16
                                                     c = c + r.Length
 
-                                                    g3.DrawArc(pen1b, b - r.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                    g3.DrawArc(pen1b, xx + b - r.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
 
                                                 Else
                                                     If Strings.Left(st, 1) = "Æ" Then
@@ -964,6 +966,8 @@ Public Class Form71
             st = st.Remove(0, 1)
 
         Next
+        g.Dispose()
+        bit.Dispose()
     End Sub
     ''' <summary>
     ''' Measures the angle at the middle point (x2,y2) between the rays to (x1,y1) and (x3,y3), and
