@@ -247,7 +247,7 @@ Public Class Form75
                 i = i + hanis.Length
                 ' The arc sweeps 170 degrees from 185, so it forms a shallow 24x10 cap over the
                 ' top of the text.
-                g.DrawArc(pen1b, k1 - hanis.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + k1 - hanis.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Æ" Then
                 ' The "+" and "-" are drawn 10 px apart so they stack into one symbol that is 17
                 ' px wide.
@@ -509,6 +509,9 @@ Public Class Form75
 
         Next
 
+        txtg.Dispose()
+        txtBitmap.Dispose()
+
     End Sub
     ''' <summary>
     ''' This is the same layout as gyou2, but it draws onto img3 through g3. Any change to the
@@ -617,7 +620,7 @@ Public Class Form75
                 g3.DrawString(hanis, Me.fnt, Brushes.Black, xx + k1 + 3, yy)
                 k1 = k1 + hanis.Length * 16
                 i = i + hanis.Length
-                g3.DrawArc(pen1b, k1 - hanis.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + k1 - hanis.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Microsoft.VisualBasic.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", Me.fnt, Brushes.Black, xx + k1 + 3, yy - 2)
                 g3.DrawString("-", Me.fnt, Brushes.Black, xx + k1 + 3, yy + 8)
@@ -838,6 +841,9 @@ Public Class Form75
 
         Next
 
+        txtg.Dispose()
+        txtBitmap.Dispose()
+
     End Sub
     ''' <summary>
     ''' Builds the six problems, one per ComboBox1..ComboBox6. For problem k, item j of its six
@@ -1039,7 +1045,7 @@ Public Class Form75
         ' The letter picks the form (A→Form11 … G→Form71), and the digit picks Monq11..Monq16
         ' through that form's default instance. An unlisted code returns empty strings, zeros, an
         ' empty kot23 and the pic already held.
-        Select Case st
+        Select Case UCase(st)
 
             Case "A1"
                 Form11.Monq11()
