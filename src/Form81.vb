@@ -177,7 +177,7 @@ Public Class Form81
                 g.DrawString(naka, fnt, Brushes.Black, xx + yoko + 3, yy)
                 yoko = yoko + naka.Length * 16
                 moji = moji + naka.Length
-                g.DrawArc(pen1b, yoko - naka.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + yoko - naka.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "£" Then
                 st = st.Remove(0, 1) & "   "
                 pos = st.IndexOf("£")
@@ -267,7 +267,7 @@ Public Class Form81
                             End If
                         End If
                     Next
-                    If bunsi.IndexOf("√") > 0 Then
+                    If bunsi.IndexOf("√") >= 0 Then
                         g.DrawLine(pen1b, rootx + zure, yy - 11, rootx + zure + 15 * rootn - 7, yy - 11)
                     End If
                     For idx As Integer = 0 To bunbo.Length - 1
@@ -393,6 +393,8 @@ Public Class Form81
             End If
             st = st.Remove(0, 1)
         Next
+        kg.Dispose()
+        kbmp.Dispose()
     End Sub
 
     Public Sub gyou23(ByVal xx As Integer, ByVal yy As Integer, ByVal st As String, ByVal su As Integer)
@@ -483,7 +485,7 @@ Public Class Form81
                 g3.DrawString(naka, fnt, Brushes.Black, xx + yoko + 3, yy)
                 yoko = yoko + naka.Length * 16
                 moji = moji + naka.Length
-                g3.DrawArc(pen1b, yoko - naka.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + yoko - naka.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + yoko + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + yoko + 3, yy + 8)
@@ -652,6 +654,8 @@ Public Class Form81
             End If
             st = st.Remove(0, 1)
         Next
+        kg.Dispose()
+        kbmp.Dispose()
     End Sub
 
     Public Function Kakudo(ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer, ByVal x3 As Integer, ByVal y3 As Integer, ByVal sen As Integer, ByVal siti As Integer, ByVal hyouji As Integer, ByVal st As String, ByVal hiti As Integer, ByVal ka As Boolean, ByVal kei As Boolean) As Single()
