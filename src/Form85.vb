@@ -280,7 +280,7 @@ Public Class Form85
                                                 g.DrawString(tmp, fnt, Brushes.Black, xx + w + 3, yy)   '1文字表示
                                                 w = w + (tmp.Length * 16)
                                                 sbn = sbn + tmp.Length '文字数に一文字数加算
-                                                g.DrawArc(pen1b, w - (tmp.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
+                                                g.DrawArc(pen1b, xx + w - (tmp.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
                                             Else
                                                 ' Draws ± as "+" over "-" 10 px lower, with a 17 px
                                                 ' advance.
@@ -545,6 +545,8 @@ Public Class Form85
 
         Next loops
 
+        jifgc.Dispose()
+        jifg.Dispose()
     End Sub
     ''' <summary>
     ''' Same layout rules as gyou2, but draws onto g3 (the 300×600 img3). A change to either routine
@@ -661,7 +663,7 @@ Public Class Form85
                                                 g3.DrawString(tmp, fnt, Brushes.Black, xx + w + 3, yy)   '1文字表示
                                                 w = w + (tmp.Length * 16)
                                                 sbn = sbn + tmp.Length '文字数に一文字数加算
-                                                g3.DrawArc(pen1b, w - (tmp.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
+                                                g3.DrawArc(pen1b, xx + w - (tmp.Length * 8) - 8, yy - 2, 24, 10, 185, 170)
                                             Else
                                                 If Strings.Left(st, 1) = "Æ" Then
                                                     g3.DrawString("+", fnt, Brushes.Black, xx + w + 3, yy - 2)   '1文字表示
@@ -861,6 +863,8 @@ Public Class Form85
 
         Next loops
 
+        jifgc.Dispose()
+        jifg.Dispose()
     End Sub
 
     ''' <summary>
@@ -1035,7 +1039,7 @@ Public Class Form85
         Next l
         zankotu = ""
         Dim tmp As String
-        tmp = st
+        tmp = UCase(st)
         Select Case tmp
             Case "A1"
                 Form11.Monq11()
