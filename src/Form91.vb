@@ -252,7 +252,7 @@ Public Class Form91
                 g.DrawString(zi, fnt, Brushes.Black, xx + sp + 3, yy)
                 sp += zi.Length * 16
                 sutu += zi.Length
-                g.DrawArc(pen1b, sp - zi.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + sp - zi.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "£" Then '斜体
                 st = st.Remove(0, 1) + "   "
                 kari = st.IndexOf("£")
@@ -351,7 +351,7 @@ Public Class Form91
                             If s1.Substring(j, 1) = "+" Or s1.Substring(j, 1) = "-" Then syou = xx1 + 5 - 14
                         End If
                     Next
-                    If s1.IndexOf("√") > 0 Then g.DrawLine(pen1b, rootx + hhuyou, yy - 11, rootx + hhuyou + 15 * rootlen - 7, yy - 11)
+                    If s1.IndexOf("√") >= 0 Then g.DrawLine(pen1b, rootx + hhuyou, yy - 11, rootx + hhuyou + 15 * rootlen - 7, yy - 11)
                     For j = 0 To s2.Length - 1
                         If s2.Substring(j, 1) >= "a" And s2.Substring(j, 1) <= "z" Then
                             g.DrawString(s2.Substring(j, 1), fntcc, Brushes.Black, xx + sp + 5 + 15 * j, 23 + yy - 12 - 5 + 2)
@@ -490,6 +490,8 @@ Public Class Form91
             End If
             st = st.Remove(0, 1)
         Next
+        bufg.Dispose()
+        buf.Dispose()
     End Sub
     ''' <summary>
     ''' Uses the same layout rules as gyou2 but draws on g3, the answer panel bitmap. The £, Þ and Ý
@@ -587,7 +589,7 @@ Public Class Form91
                 g3.DrawString(zi, fnt, Brushes.Black, xx + sp + 3, yy)
                 sp += zi.Length * 16
                 sutu += zi.Length
-                g3.DrawArc(pen1b, sp - zi.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + sp - zi.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then '＋−
                 g3.DrawString("+", fnt, Brushes.Black, xx + sp + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + sp + 3, yy + 8)
@@ -755,6 +757,8 @@ Public Class Form91
             End If
             st = st.Remove(0, 1)
         Next
+        bufg.Dispose()
+        buf.Dispose()
     End Sub
 
     ''' <summary>
