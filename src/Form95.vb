@@ -244,7 +244,7 @@ Partial Public Class Form95
                 g.DrawString(st1, fnt, Brushes.Black, xx + ww + 3, yy)
                 ww = ww + st1.Length * 16
                 k = k + st1.Length
-                g.DrawArc(pen1b, ww - st1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + ww - st1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
 
             ElseIf Microsoft.VisualBasic.Strings.Left(st, 1) = "Æ" Then '-+ ○プラス、マイナス
                 g.DrawString("+", fnt, Brushes.Black, xx + ww + 3, yy - 2)
@@ -443,6 +443,8 @@ Partial Public Class Form95
             End If
             st = st.Remove(0, 1)
         Next
+        gk.Dispose()
+        imgk.Dispose()
     End Sub
 
 
@@ -537,7 +539,7 @@ Partial Public Class Form95
                 g3.DrawString(st1, fnt, Brushes.Black, xx + ww + 3, yy)
                 ww = ww + st1.Length * 16
                 k = k + st1.Length
-                g3.DrawArc(pen1b, ww - st1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + ww - st1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
 
             ElseIf Microsoft.VisualBasic.Strings.Left(st, 1) = "Æ" Then '-+ ○プラス、マイナス
                 g3.DrawString("+", fnt, Brushes.Black, xx + ww + 3, yy - 2)
@@ -705,6 +707,8 @@ Partial Public Class Form95
             End If
             st = st.Remove(0, 1)
         Next
+        gk.Dispose()
+        imgk.Dispose()
     End Sub
 
     ''' <summary>
@@ -880,7 +884,7 @@ Partial Public Class Form95
             itis(ik) = 0
         Next
         zan = ""
-        Select Case st
+        Select Case UCase(st)
             Case "A1"
                 Form11.Monq11()
                 For i = 1 To 6
