@@ -244,7 +244,7 @@ Public Class Form101
                 g.DrawString(s1, fnt, Brushes.Black, xx + i + 3, yy)
                 i = i + s1.Length * 16
                 j = j + s1.Length
-                g.DrawArc(pen1b, i - s1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g.DrawArc(pen1b, xx + i - s1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "£" Then
                 st = st.Remove(0, 1) + "   "
                 k = st.IndexOf("£")
@@ -578,7 +578,7 @@ Public Class Form101
                 g3.DrawString(s1, fnt, Brushes.Black, xx + i + 3, yy)
                 i = i + s1.Length * 16
                 j = j + s1.Length
-                g3.DrawArc(pen1b, i - s1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + i - s1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then '±を描く
                 g3.DrawString("+", fnt, Brushes.Black, xx + i + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + i + 3, yy + 8)

@@ -789,7 +789,7 @@ Public Class Form11
                                                     g3.DrawString(zanho, fnt, Brushes.Black, xx + hou + 3, yy)
                                                     hou = hou + zanho.Length * 16
                                                     kaz = kaz + zanho.Length
-                                                    g3.DrawArc(pen1b, hou - zanho.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                    g3.DrawArc(pen1b, xx + hou - zanho.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                                 Else
                                                     If Strings.Left(st, 1) = "Æ" Then ' +-
                                                         g3.DrawString("+", fnt, Brushes.Black, xx + hou + 3, yy - 2)

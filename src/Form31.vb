@@ -279,7 +279,7 @@ Public Class Form31
                                                             g.DrawString(tb1, fnt, Brushes.Black, xx + n0 + 3, yy)
                                                             n0 = n0 + tb1.Length * 16
                                                             i = i + tb1.Length
-                                                            g.DrawArc(pen1b, n0 - tb1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                            g.DrawArc(pen1b, xx + n0 - tb1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                                         Else
                                                             ' The width counts two-byte characters as 32 px and
                                                             ' one-byte ones as 14. "ab角" has 4 bytes in 3
@@ -723,7 +723,7 @@ Public Class Form31
                                                     g3.DrawString(tb1, fnt, Brushes.Black, xx + n0 + 3, yy)
                                                     n0 = n0 + tb1.Length * 16
                                                     i = i + tb1.Length
-                                                    g3.DrawArc(pen1b, n0 - tb1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                    g3.DrawArc(pen1b, xx + n0 - tb1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                                 Else
                                                     If Microsoft.VisualBasic.Left(st, 1) = "Æ" Then
                                                         g3.DrawString("+", fnt, Brushes.Black, xx + n0 + 3, yy - 2)

@@ -618,7 +618,7 @@ Public Class Form41
                 g3.DrawString(hankan, fnt, Brushes.Black, xx + hiti + 3, yy)
                 hiti += hankan.Length * 16
                 moziban += hankan.Length
-                g3.DrawArc(pen1b, hiti - hankan.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + hiti - hankan.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fnt, Brushes.Black, xx + hiti + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + hiti + 3, yy + 8)

@@ -614,7 +614,7 @@ Public Class Form51
                 g3.DrawString(g1, fnt, Brushes.Black, xx + x + 3, yy)
                 x = x + g1.Length * 16
                 x1 = x1 + g1.Length
-                g3.DrawArc(pen1b, x - g1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + x - g1.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then  '+−
                 g3.DrawString("+", fnt, Brushes.Black, xx + x + 3, yy - 2)
                 g3.DrawString("-", fnt, Brushes.Black, xx + x + 3, yy + 8)

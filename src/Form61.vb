@@ -308,7 +308,7 @@ Public Class Form61
 
                                                             kara += zz.Length * 16
                                                             saikai += zz.Length
-                                                            g.DrawArc(pen1b, kara - zz.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                            g.DrawArc(pen1b, xx + kara - zz.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
 
                                                         Else
                                                             ' "£...£" draws the enclosed text in italics. Its
@@ -780,7 +780,7 @@ Public Class Form61
 
                                                     kara += zz.Length * 16
                                                     saikai += zz.Length
-                                                    g3.DrawArc(pen1b, kara - zz.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                                                    g3.DrawArc(pen1b, xx + kara - zz.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                                                 Else
 
                                                     If Strings.Left(st, 1) = "Æ" Then

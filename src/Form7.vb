@@ -272,7 +272,7 @@ Public Class Form7
                         g.DrawString(naka, fonttype1, Brushes.Black, xx + i + 3, yy)
                         i = i + naka.Length * 16
                         j = j + naka.Length
-                        g.DrawArc(pen1b, i - naka.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                        g.DrawArc(pen1b, xx + i - naka.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
                     ElseIf Strings.Left(st, 1) = "£" Then
                         ' £text£ is always set in fnti, the italic Mincho, even when the bold set
                         ' is chosen. LenB - Length counts double-byte characters, which advance 32
@@ -611,7 +611,7 @@ Public Class Form7
                 g3.DrawString(naka, fonttype1, Brushes.Black, xx + i + 3, yy)
                 i = i + naka.Length * 16
                 j = j + naka.Length
-                g3.DrawArc(pen1b, i - naka.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
+                g3.DrawArc(pen1b, xx + i - naka.Length * 8 - 8, yy - 2, 24, 10, 185, 170)
             ElseIf Strings.Left(st, 1) = "Æ" Then
                 g3.DrawString("+", fonttype1, Brushes.Black, xx + i + 3, yy - 2)
                 g3.DrawString("-", fonttype1, Brushes.Black, xx + i + 3, yy + 8)
