@@ -343,7 +343,7 @@ Public Class Form101
                         End If
 
                     Next
-                    If s1.IndexOf("√") > 0 Then
+                    If s1.IndexOf("√") >= 0 Then
                         g.DrawLine(pen1b, kw + kr, yy - 11, kw + kr + 15 * kx - 7, yy - 11)
                     End If
                     For i4 = 0 To s2.Length - 1

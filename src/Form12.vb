@@ -300,10 +300,10 @@ Public Class Form12
                                 End If
                             End If
                         Next
-                        ' The overline runs 15 px per arg character less 7, and only when √ is not
-                        ' the first character (IndexOf > 0). For 2√3: arg = 3 - 1 = 2, so the line
+                        ' The overline runs 15 px per arg character less 7, whenever the numerator
+                        ' holds a √ (IndexOf >= 0). For 2√3: arg = 3 - 1 = 2, so the line
                         ' is 23 px.
-                        If stbunsi.IndexOf("√") > 0 Then
+                        If stbunsi.IndexOf("√") >= 0 Then
                             g.DrawLine(pen1b, r + hosei, yy - 11, r + hosei + 15 * arg - 7, yy - 11)
                         End If
                         For chisei = 0 To stbunbo.Length - 1

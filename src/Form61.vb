@@ -455,7 +455,7 @@ Public Class Form61
                                                                                                         If sita = 6 Then If zz.Substring(i, 1) = "+" Or zz.Substring(i, 1) = "-" Then itt = justx + 5 - 14
                                                                                                     End If
                                                                                                 Next
-                                                                                                If zz.IndexOf("√") > 0 Then
+                                                                                                If zz.IndexOf("√") >= 0 Then
                                                                                                     g.DrawLine(pen1b, dai2 + hosei, yy - 11, dai2 + hosei + 15 * dai1 - 7, yy - 11)
                                                                                                 End If
 

@@ -371,7 +371,7 @@ Public Class Form7
                                     End If
                                 End If
                             Next
-                            If n1.IndexOf("√") > 0 Then
+                            If n1.IndexOf("√") >= 0 Then
                                 g.DrawLine(pen1b, ruutoichi + hosei, yy - 11, ruutoichi + hosei + 15 * ruutoketa - 7, yy - 11)
                             End If
                             For l = 0 To n2.Length - 1
