@@ -256,7 +256,7 @@ Public Class Form101
                 st = st.Remove(0, k) + s2
                 g.DrawString(s1, fnti, Brushes.Black, xx + i + 3, yy)
                 If s1.Length = LenB(s1) Then
-                    i = i + s1.Length * 32
+                    i = i + s1.Length * 14
                     j = j + s1.Length
                 Else
                     i = i + (LenB(s1) - s1.Length) * 32 + (s1.Length - (LenB(s1) - s1.Length)) * 14

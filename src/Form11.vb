@@ -331,9 +331,9 @@ Public Class Form11
                                                                 Next
                                                                 st = st.Remove(0, keiha) + keis
                                                                 g.DrawString(zanho, fnti, Brushes.Black, xx + hou + 3, yy)
-                                                                ' All single-byte: 32 pixels each.
+                                                                ' All single-byte: 14 pixels each.
                                                                 If zanho.Length = LenB(zanho) Then
-                                                                    hou = hou + zanho.Length * 32
+                                                                    hou = hou + zanho.Length * 14
                                                                     kaz = kaz + zanho.Length
                                                                 Else
                                                                     ' LenB - Length is the number of double-byte

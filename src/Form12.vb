@@ -210,7 +210,7 @@ Public Class Form12
                 st = st.Remove(0, k) + stwork
                 g.DrawString(stbunsi, fnti, Brushes.Black, xx + i + 3, yy)
                 If stbunsi.Length = LenB(stbunsi) Then
-                    i = i + stbunsi.Length * 32
+                    i = i + stbunsi.Length * 14
                     j = j + stbunsi.Length
                 Else
                     i += (LenB(stbunsi) - stbunsi.Length) * 32 + (stbunsi.Length - (LenB(stbunsi) - stbunsi.Length)) * 14

@@ -315,7 +315,7 @@ Public Class Form21
                 ' are half-width (14 px). Example: "角a" has LenB 3 and Length 2, so one full-width
                 ' plus one half-width character gives 46 px.
                 If buf3.Length = LenB(buf3) Then
-                    basex = basex + buf3.Length * 32
+                    basex = basex + buf3.Length * 14
                     suu = suu + buf3.Length
                 Else
                     basex = basex + (LenB(buf3) - buf3.Length) * 32 + (buf3.Length - (LenB(buf3) - buf3.Length)) * 14

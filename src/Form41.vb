@@ -267,12 +267,12 @@ Public Class Form41
                 st = st.Remove(0, mojiban) + sp
 
                 g.DrawString(hankan, fnti, Brushes.Black, xx + hiti + 3, yy)
-                ' A £ run is italic. If every character is half-width, each one counts 32 px.
+                ' A £ run is italic. If every character is half-width, each one counts 14 px.
                 ' Otherwise full-width characters count 32 px and half-width ones 14 px. Example:
                 ' "角A" is 2 characters in 3 bytes, so 46 px and 1.5 units; the half is rounded
                 ' when stored in the Integer.
                 If hankan.Length = LenB(hankan) Then
-                    hiti += hankan.Length * 32
+                    hiti += hankan.Length * 14
                     moziban += hankan.Length
                 Else
                     hiti += (LenB(hankan) - hankan.Length) * 32 + (hankan.Length - (LenB(hankan) - hankan.Length)) * 14

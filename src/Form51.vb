@@ -278,10 +278,10 @@ Public Class Form51
                 st = st.Remove(0, i) + g4
                 g.DrawString(g1, fnti, Brushes.Black, xx + x + 3, yy)
                 ' LenB minus Length counts the double-byte characters. A span with none advances
-                ' 32 px per character. A mixed span gives 32 px to each double-byte character and
+                ' 14 px per character. A mixed span gives 32 px to each double-byte character and
                 ' 14 to each single-byte one: "aあ" has LenB 3 and length 2, so one of each, 46 px.
                 If g1.Length = LenB(g1) Then
-                    x = x + g1.Length * 32
+                    x = x + g1.Length * 14
                     x1 = x1 + g1.Length
                 Else
                     x = x + (LenB(g1) - g1.Length) * 32 + (g1.Length - (LenB(g1) - g1.Length)) * 14

@@ -326,7 +326,7 @@ Public Class Form61
                                                                 st = st.Remove(0, itt) & zan1
                                                                 g.DrawString(zz, fnti, Brushes.Black, xx + kara + 3, yy)
                                                                 If zz.Length = LenB(zz) Then
-                                                                    kara += zz.Length * 32
+                                                                    kara += zz.Length * 14
                                                                     saikai += zz.Length
 
                                                                 Else

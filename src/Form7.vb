@@ -288,7 +288,7 @@ Public Class Form7
                         st = st.Remove(0, ti) + hajime
                         g.DrawString(naka, fnti, Brushes.Black, xx + i + 3, yy)
                         If naka.Length = LenB(naka) Then
-                            i = i + naka.Length * 32
+                            i = i + naka.Length * 14
                             j = j + naka.Length
                         Else
                             i = i + (LenB(naka) - naka.Length) * 32 + (naka.Length - (LenB(naka) - naka.Length)) * 14

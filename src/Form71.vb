@@ -316,13 +316,13 @@ Public Class Form71
 
                                                                 g.DrawString(r, fnti, Brushes.Black, xx + b + 3, yy)
                                                                 ' Width of italic text. Text that is all single-byte
-                                                                ' takes 32 px per character. Otherwise each
+                                                                ' takes 14 px per character. Otherwise each
                                                                 ' double-byte character (LenB − Length of them)
                                                                 ' takes 32 px and each single-byte one 14 px.
                                                                 ' Example: r = "x角" has LenB 3 and Length 2, so 32 +
                                                                 ' 14 = 46 px.
                                                                 If r.Length = LenB(r) Then
-                                                                    b = b + r.Length * 32
+                                                                    b = b + r.Length * 14
                                                                     c = c + r.Length
                                                                 Else
                                                                     b = b + (LenB(r) - r.Length) * 32 + (r.Length - (LenB(r) - r.Length)) * 14

@@ -189,7 +189,7 @@ Public Class Form81
                 st = st.Remove(0, pos) & pad
                 g.DrawString(naka, fnti, Brushes.Black, xx + yoko + 3, yy)
                 If naka.Length = LenB(naka) Then
-                    yoko = yoko + naka.Length * 32
+                    yoko = yoko + naka.Length * 14
                     moji = moji + naka.Length
                 Else
                     yoko = yoko + (LenB(naka) - naka.Length) * 32 + (naka.Length - (LenB(naka) - naka.Length)) * 14

@@ -264,7 +264,7 @@ Public Class Form91
                 st = st.Remove(0, kari) + s2
                 g.DrawString(zi, fnti, Brushes.Black, xx + sp + 3, yy)
                 If zi.Length = LenB(zi) Then
-                    sp += zi.Length * 32
+                    sp += zi.Length * 14
                     sutu += zi.Length
                 Else
                     ' LenB minus Length counts the double-byte characters, each 32 px wide; the
