@@ -399,7 +399,7 @@ Public Class Form101
                             k2 = k2 + 10
                         Else
                             If s1.Substring(i2, 1) >= "a" And s1.Substring(i2, 1) <= "z" Then
-                                g.DrawString(s1.Substring(i2, 1), fntcc, Brushes.Black, k2, yy - 12 - 5)
+                                g.DrawString(s1.Substring(i2, 1), fntcc, Brushes.Black, k2, yy - 12 - 5 + 2)
                             Else
                                 g.DrawString(s1.Substring(i2, 1), fnt, Brushes.Black, k2, yy - 12)
                             End If

@@ -539,7 +539,7 @@ Public Class Form11
                                                                                                                 rx2 = rx2 + 10
                                                                                                             Else
                                                                                                                 If zanho.Substring(k2, 1) >= "a" And zanho.Substring(k2, 1) <= "z" Then
-                                                                                                                    g.DrawString(zanho.Substring(k2, 1), fntcc, Brushes.Black, rx2, yy - 12 - 5)
+                                                                                                                    g.DrawString(zanho.Substring(k2, 1), fntcc, Brushes.Black, rx2, yy - 12 - 5 + 2)
                                                                                                                 Else
                                                                                                                     g.DrawString(zanho.Substring(k2, 1), fnt, Brushes.Black, rx2, yy - 12)
                                                                                                                 End If

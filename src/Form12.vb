@@ -361,7 +361,7 @@ Public Class Form12
                                 g.DrawString("2", fonttype2, Brushes.Black, k + 4, yy - 12)
                                 k = k + 10
                             ElseIf stbunsi.Substring(seto, 1) >= "a" And stbunsi.Substring(seto, 1) <= "z" Then
-                                g.DrawString(stbunsi.Substring(seto, 1), fonttype3, Brushes.Black, k, yy - 12 - 5)
+                                g.DrawString(stbunsi.Substring(seto, 1), fonttype3, Brushes.Black, k, yy - 12 - 5 + 2)
                                 k = k + 14
                             Else
                                 g.DrawString(stbunsi.Substring(seto, 1), fonttype1, Brushes.Black, k, yy - 12)

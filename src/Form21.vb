@@ -481,7 +481,7 @@ Public Class Form21
                                             saiyuk = saiyuk + 10
                                         Else
                                             If str1.Substring(i2, 1) >= "a" And str1.Substring(i2, 1) <= "z" Then
-                                                g.DrawString(str1.Substring(i2, 1), fntcc, Brushes.Black, saiyuk, yy - 12 - 5)
+                                                g.DrawString(str1.Substring(i2, 1), fntcc, Brushes.Black, saiyuk, yy - 12 - 5 + 2)
                                             Else
                                                 g.DrawString(str1.Substring(i2, 1), fnt, Brushes.Black, saiyuk, yy - 12)
                                             End If

@@ -348,7 +348,7 @@ Public Class Form25
                                 dd = dd + 10
                             Else
                                 If aa.Substring(aa1, 1) >= "a" And aa.Substring(aa1, 1) <= "z" Then
-                                    g.DrawString(aa.Substring(aa1, 1), fntcc, Brushes.Black, dd, yy - 12 - 5)
+                                    g.DrawString(aa.Substring(aa1, 1), fntcc, Brushes.Black, dd, yy - 12 - 5 + 2)
                                 Else
                                     g.DrawString(aa.Substring(aa1, 1), fnt, Brushes.Black, dd, yy - 12)
                                 End If

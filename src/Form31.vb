@@ -482,7 +482,7 @@ Public Class Form31
                                                                                                                 yy1 = yy1 + 10
                                                                                                             Else
                                                                                                                 If tb1.Substring(ib, 1) >= CHR(&H61) And tb1.Substring(ib, 1) <= CHR(122) Then
-                                                                                                                    g.DrawString(tb1.Substring(ib, 1), fntcc, Brushes.Black, yy1, yy - 12 - 5)
+                                                                                                                    g.DrawString(tb1.Substring(ib, 1), fntcc, Brushes.Black, yy1, yy - 12 - 5 + 2)
                                                                                                                 Else
                                                                                                                     g.DrawString(tb1.Substring(ib, 1), fnt, Brushes.Black, yy1, yy - 12)
 

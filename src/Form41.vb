@@ -422,7 +422,7 @@ Public Class Form41
                             g.DrawString("2", fntt, Brushes.Black, xx2 + 4, yy - 12)
                             xx2 = xx2 + 10
                         ElseIf bun1.Substring(j, 1) >= "a" And bun1.Substring(j, 1) <= "z" Then
-                            g.DrawString(bun1.Substring(j, 1), fntcc, Brushes.Black, xx2, yy - 12 - 5)
+                            g.DrawString(bun1.Substring(j, 1), fntcc, Brushes.Black, xx2, yy - 12 - 5 + 2)
                             xx2 = xx2 + 14
                         Else
                             g.DrawString(bun1.Substring(j, 1), fnt, Brushes.Black, xx2, yy - 12)

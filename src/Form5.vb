@@ -404,7 +404,7 @@ Public Class Form5
                         Else
                             If ho1.Substring(kat, 1) >= "a" And
                                 ho1.Substring(kat, 1) <= "z" Then
-                                g.DrawString(ho1.Substring(kat, 1), fntcc, Brushes.Black, l, yy - 12 - 5)
+                                g.DrawString(ho1.Substring(kat, 1), fntcc, Brushes.Black, l, yy - 12 - 5 + 2)
                             Else
                                 g.DrawString(ho1.Substring(kat, 1), fnt, Brushes.Black, l, yy - 12)
                             End If

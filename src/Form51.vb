@@ -418,7 +418,7 @@ Public Class Form51
                                 g.DrawString("2", fntt, Brushes.Black, j + 4, yy - 12)
                                 j = j + 10
                             ElseIf main.Substring(y, 1) >= "a" And main.Substring(y, 1) <= "z" Then
-                                g.DrawString(main.Substring(y, 1), fntcc, Brushes.Black, j, yy - 12 - 5)
+                                g.DrawString(main.Substring(y, 1), fntcc, Brushes.Black, j, yy - 12 - 5 + 2)
                                 j = j + 14 '2base
                             Else
                                 g.DrawString(main.Substring(y, 1), fnt, Brushes.Black, j, yy - 12)

@@ -421,7 +421,7 @@ Public Class Form55
                                                                                         startxs = startxs + 10
                                                                                     Else
                                                                                         If bun.Substring(ss, 1) >= "a" And bun.Substring(ss, 1) <= "z" Then
-                                                                                            g.DrawString(bun.Substring(ss, 1), fntcc, Brushes.Black, startxs, yy - 12 - 5)
+                                                                                            g.DrawString(bun.Substring(ss, 1), fntcc, Brushes.Black, startxs, yy - 12 - 5 + 2)
                                                                                         Else
                                                                                             g.DrawString(bun.Substring(ss, 1), fnt, Brushes.Black, startxs, yy - 12)
                                                                                         End If

@@ -534,7 +534,7 @@ Public Class Form61
                                                                                                                 justx += 10
                                                                                                             Else
                                                                                                                 If zz.Substring(i, 1) >= "a" And zz.Substring(i, 1) <= "z" Then
-                                                                                                                    g.DrawString(zz.Substring(i, 1), fntcc, Brushes.Black, justx, yy - 12 - 5)
+                                                                                                                    g.DrawString(zz.Substring(i, 1), fntcc, Brushes.Black, justx, yy - 12 - 5 + 2)
                                                                                                                 Else
                                                                                                                     g.DrawString(zz.Substring(i, 1), fnt, Brushes.Black, justx, yy - 12)
                                                                                                                 End If

@@ -427,7 +427,7 @@ Public Class Form7
                                     koordinateX = koordinateX + 10
                                 Else
                                     If n1.Substring(l, 1) >= "a" And n1.Substring(l, 1) <= "z" Then
-                                        g.DrawString(n1.Substring(l, 1), fonttype3, Brushes.Black, koordinateX, yy - 12 - 5)
+                                        g.DrawString(n1.Substring(l, 1), fonttype3, Brushes.Black, koordinateX, yy - 12 - 5 + 2)
                                     Else
                                         g.DrawString(n1.Substring(l, 1), fonttype1, Brushes.Black, koordinateX, yy - 12)
                                     End If

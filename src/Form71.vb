@@ -498,7 +498,7 @@ Public Class Form71
                                                                                                         i = i + 10
                                                                                                     Else
                                                                                                         If p.Substring(j, 1) >= "a" And p.Substring(j, 1) <= "z" Then
-                                                                                                            g.DrawString(p.Substring(j, 1), fntcc, Brushes.Black, i, yy - 12 - 5)
+                                                                                                            g.DrawString(p.Substring(j, 1), fntcc, Brushes.Black, i, yy - 12 - 5 + 2)
                                                                                                             i = i + 14
                                                                                                         Else
                                                                                                             g.DrawString(p.Substring(j, 1), fnt, Brushes.Black, i, yy - 12)

@@ -408,7 +408,7 @@ Public Class Form75
                                                 ' This italic-letter offset is 2 px higher than the
                                                 ' matching line in gyou23. Keep that in mind when
                                                 ' bringing the twins into step.
-                                                g.DrawString(mo1.Substring(h, 1), Me.fntcc, Brushes.Black, n11, yy - 12 - 5)
+                                                g.DrawString(mo1.Substring(h, 1), Me.fntcc, Brushes.Black, n11, yy - 12 - 5 + 2)
                                             Else
                                                 g.DrawString(mo1.Substring(h, 1), Me.fnt, Brushes.Black, n11, yy - 12)
 

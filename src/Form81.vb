@@ -321,7 +321,7 @@ Public Class Form81
                                 xpos = xpos + 10
                             Else
                                 If bunsi.Substring(idx, 1) >= "a" And bunsi.Substring(idx, 1) <= "z" Then
-                                    g.DrawString(bunsi.Substring(idx, 1), fntcc, Brushes.Black, xpos, yy - 12 - 5)
+                                    g.DrawString(bunsi.Substring(idx, 1), fntcc, Brushes.Black, xpos, yy - 12 - 5 + 2)
                                 Else
                                     g.DrawString(bunsi.Substring(idx, 1), fnt, Brushes.Black, xpos, yy - 12)
                                 End If

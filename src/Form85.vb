@@ -432,7 +432,7 @@ Public Class Form85
                                                                                                 ii = ii + 10
                                                                                             Else
                                                                                                 If tmp.Substring(loopx, 1) >= "a" And tmp.Substring(loopx, 1) <= "z" Then
-                                                                                                    g.DrawString(tmp.Substring(loopx, 1), fntcc, Brushes.Black, ii, yy - 12 - 5)   '1文字表示
+                                                                                                    g.DrawString(tmp.Substring(loopx, 1), fntcc, Brushes.Black, ii, yy - 12 - 5 + 2)   '1文字表示
                                                                                                 Else
                                                                                                     g.DrawString(tmp.Substring(loopx, 1), fnt, Brushes.Black, ii, yy - 12)   '1文字表示
                                                                                                 End If

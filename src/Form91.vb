@@ -405,7 +405,7 @@ Public Class Form91
                             xx1 += 10
                         Else
                             If s1.Substring(j, 1) >= "a" And s1.Substring(j, 1) <= "z" Then
-                                g.DrawString(s1.Substring(j, 1), fntcc, Brushes.Black, xx1, yy - 12 - 5)
+                                g.DrawString(s1.Substring(j, 1), fntcc, Brushes.Black, xx1, yy - 12 - 5 + 2)
                             Else
                                 g.DrawString(s1.Substring(j, 1), fnt, Brushes.Black, xx1, yy - 12)
                             End If

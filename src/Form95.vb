@@ -371,7 +371,7 @@ Partial Public Class Form95
                                 x = x + 10
                             Else
                                 If st1.Substring(gg, 1) >= "a" And st1.Substring(gg, 1) <= "z" Then
-                                    g.DrawString(st1.Substring(gg, 1), fntcc, Brushes.Black, x, yy - 12 - 5)
+                                    g.DrawString(st1.Substring(gg, 1), fntcc, Brushes.Black, x, yy - 12 - 5 + 2)
                                 Else
                                     g.DrawString(st1.Substring(gg, 1), fnt, Brushes.Black, x, yy - 12)
                                 End If
