@@ -1002,7 +1002,7 @@ lop1:
             mnum(musu2) = Nothing
         Next
         pck = ""
-        Select Case st
+        Select Case UCase(st)
             Case "A1"
                 Form11.Monq11()
                 For musu2 = 1 To 6

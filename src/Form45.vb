@@ -998,7 +998,7 @@ Public Class Form45
         kotaw = ""
         ' A code that matches no Case yields empty questions and answers, zero positions, kotaw ""
         ' and whatever pic already holds.
-        Select Case st
+        Select Case UCase(st)
             Case "A1"
                 Form11.Monq11()
                 For i As Integer = 1 To 6

@@ -1046,7 +1046,7 @@ nlabel:     '二回似たやつがきたらもどる
         Next
         ' Each case sets tituba to a fixed "1", "2" or "3"; mon1 stores it in za.
         tituba = ""
-        Select Case st
+        Select Case UCase(st)
             Case "A1"
                 Form11.Monq11()
                 For i = 1 To 6
