@@ -623,7 +623,7 @@ Public Class Form101
                     ss = 0
                     For i2 = 0 To s1.Length - 1
                         If s1.Substring(i2, 1) = "√" Then
-                            g3.DrawString("√", fnt, Brushes.Black, k2, yy - 12)
+                            g3.DrawString("√", fnt, Brushes.Black, k2 + kr, yy - 12)
                             kl = k2 + 15 + 5
                             k2 = k2 + 15 + 2
                             kf = 6
@@ -649,6 +649,14 @@ Public Class Form101
                             End If
                         End If
                     Next
+                    If kf = 6 Then
+                        km = k2 + 5
+                        If km > ss And ss > 0 Then
+                            g3.DrawLine(pen1b, kl + kr, yy - 11, ss + kr, yy - 11)
+                        Else
+                            g3.DrawLine(pen1b, kl + kr, yy - 11, km + kr, yy - 11)
+                        End If
+                    End If
                     For i4 = 0 To s2.Length - 1
                         If s2.Substring(i4, 1) >= "a" And s2.Substring(i4, 1) <= "z" Then
                             g3.DrawString(s2.Substring(i4, 1), fntcc, Brushes.Black, xx + i + 5 + 15 * i4, 23 + yy - 12 - 5 + 2)

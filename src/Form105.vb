@@ -334,7 +334,7 @@ Public Class Form105
                     For y = 0 To syati1.Length - 1
 
                         If syati1.Substring(y, 1) = "√" Then
-                            g.DrawString("√", fnt, Brushes.Black, xx2, yy - 12)
+                            g.DrawString("√", fnt, Brushes.Black, xx2 + tsu, yy - 12)
                             syati1l = xx2 + 15 + 5
                             xx2 = xx2 + 15 + 2
                             kru = 6
@@ -359,6 +359,14 @@ Public Class Form105
                             End If
                         End If
                     Next
+                    If kru = 6 Then
+                        syati2l = xx2 + 5
+                        If syati2l > lhosi And lhosi > 0 Then
+                            g.DrawLine(pen1b, syati1l + tsu, yy - 11, lhosi + tsu, yy - 11)
+                        Else
+                            g.DrawLine(pen1b, syati1l + tsu, yy - 11, syati2l + tsu, yy - 11)
+                        End If
+                    End If
                     For z = 0 To syati2.Length - 1
                         '半角の時
                         If syati2.Substring(z, 1) >= "a" And syati2.Substring(z, 1) <= "z" Then
@@ -661,7 +669,7 @@ Public Class Form105
                     For y = 0 To syati1.Length - 1
 
                         If syati1.Substring(y, 1) = "√" Then
-                            g3.DrawString("√", fnt, Brushes.Black, xx2, yy - 12)
+                            g3.DrawString("√", fnt, Brushes.Black, xx2 + tsu, yy - 12)
                             syati1l = xx2 + 15 + 5
                             xx2 = xx2 + 15 + 2
                             kru = 6
@@ -686,6 +694,14 @@ Public Class Form105
                             End If
                         End If
                     Next
+                    If kru = 6 Then
+                        syati2l = xx2 + 5
+                        If syati2l > lhosi And lhosi > 0 Then
+                            g3.DrawLine(pen1b, syati1l + tsu, yy - 11, lhosi + tsu, yy - 11)
+                        Else
+                            g3.DrawLine(pen1b, syati1l + tsu, yy - 11, syati2l + tsu, yy - 11)
+                        End If
+                    End If
                     For z = 0 To syati2.Length - 1
                         '半角の時
                         If syati2.Substring(z, 1) >= "a" And syati2.Substring(z, 1) <= "z" Then

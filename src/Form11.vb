@@ -883,6 +883,14 @@ Public Class Form11
                                                                                         End If
 
                                                                                     Next
+                                                                                    If keiha2 = 6 Then
+                                                                                        ixk = rx2 + 5
+                                                                                        If ixk > xk2 And xk2 > 0 Then
+                                                                                            g3.DrawLine(pen1b, xk + zzz, yy - 11, xk2 + zzz, yy - 11)
+                                                                                        Else
+                                                                                            g3.DrawLine(pen1b, xk + zzz, yy - 11, ixk + zzz, yy - 11)
+                                                                                        End If
+                                                                                    End If
                                                                                     For k2 = 0 To keis.Length - 1
                                                                                         If keis.Substring(k2, 1) >= "a" And keis.Substring(k2, 1) <= "z" Then
                                                                                             g3.DrawString(keis.Substring(k2, 1), fntcc, Brushes.Black, xx + hou + 5 + 15 * k2, 23 + yy - 12 - 5 + 2)

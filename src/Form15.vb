@@ -268,7 +268,7 @@ Public Class Form15
                         ' This is a literal √ inside a fraction. knum widens the bar and the
                         ' advance by 6 px, and knum2 moves the denominator right by 2 px.
                         If qyy.Substring(i, 1) = "√" Then
-                            g.DrawString("√", fnt, Brushes.Black, me1, yy - 12)
+                            g.DrawString("√", fnt, Brushes.Black, me1 + me3, yy - 12)
                             me11 = me1 + 15 + 5
                             me1 = me1 + 15 + 2
                             knum = 6
@@ -296,6 +296,14 @@ Public Class Form15
                             End If
                         End If
                     Next
+                    If knum = 6 Then
+                        me22 = me1 + 5
+                        If me22 > me12 And me12 > 0 Then
+                            g.DrawLine(pen1b, me11 + me3, yy - 11, me12 + me3, yy - 11)
+                        Else
+                            g.DrawLine(pen1b, me11 + me3, yy - 11, me22 + me3, yy - 11)
+                        End If
+                    End If
                     For i = 0 To qxx.Length - 1
                         If qxx.Substring(i, 1) >= "a" And qxx.Substring(i, 1) <= "z" Then
                             g.DrawString(qxx.Substring(i, 1), fntcc, Brushes.Black, xx + iti + 5 + 15 * i, 23 + yy - 12 - 5 + 2)
@@ -556,7 +564,7 @@ Public Class Form15
                     me12 = 0
                     For i = 0 To qyy.Length - 1
                         If qyy.Substring(i, 1) = "√" Then
-                            g3.DrawString("√", fnt, Brushes.Black, me1, yy - 12)
+                            g3.DrawString("√", fnt, Brushes.Black, me1 + me3, yy - 12)
                             me11 = me1 + 15 + 5
                             me1 = me1 + 15 + 2
                             knum = 6
@@ -582,6 +590,14 @@ Public Class Form15
                             End If
                         End If
                     Next
+                    If knum = 6 Then
+                        me22 = me1 + 5
+                        If me22 > me12 And me12 > 0 Then
+                            g3.DrawLine(pen1b, me11 + me3, yy - 11, me12 + me3, yy - 11)
+                        Else
+                            g3.DrawLine(pen1b, me11 + me3, yy - 11, me22 + me3, yy - 11)
+                        End If
+                    End If
                     For i = 0 To qxx.Length - 1
                         If qxx.Substring(i, 1) >= "a" And qxx.Substring(i, 1) <= "z" Then
                             g3.DrawString(qxx.Substring(i, 1), fntcc, Brushes.Black, xx + iti + 5 + 15 * i, 23 + yy - 12 - 5 + 2)

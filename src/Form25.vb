@@ -278,10 +278,10 @@ Public Class Form25
                         sa2 = 0
                         ssp1 = 0
                         For aa1 = 0 To aa.Length - 1
-                            ' A root sign sets ccs = 6 and sa2 = 2. The overline start ss1 is set
-                            ' here, but in this branch no overline is drawn.
+                            ' A root sign sets ccs = 6 and sa2 = 2, and ss1 is where its overline
+                            ' starts.
                             If aa.Substring(aa1, 1) = "√" Then
-                                g.DrawString("√", fnt, Brushes.Black, dd, yy - 12)
+                                g.DrawString("√", fnt, Brushes.Black, dd + adr, yy - 12)
                                 ss1 = dd + 15 + 5
                                 dd = dd + 15 + 2
                                 ccs = 6
@@ -309,6 +309,14 @@ Public Class Form25
                                 End If
                             End If
                         Next
+                        If ccs = 6 Then
+                            sap = dd + 5
+                            If sap > ssp1 And ssp1 > 0 Then
+                                g.DrawLine(pen1b, ss1 + adr, yy - 11, ssp1 + adr, yy - 11) ' yy-12を-11にした
+                            Else
+                                g.DrawLine(pen1b, ss1 + adr, yy - 11, sap + adr, yy - 11) ' yy-12を-11にした
+                            End If
+                        End If
                         For bb1 = 0 To bb.Length - 1
                             If bb.Substring(bb1, 1) >= "a" And bb.Substring(bb1, 1) <= "z" Then
                                 g.DrawString(bb.Substring(bb1, 1), fntcc, Brushes.Black, xx + gyoucounta + 5 + 15 * bb1, 23 + yy - 12 + -5 + 2)
@@ -576,7 +584,7 @@ Public Class Form25
                         ssp1 = 0
                         For aa1 = 0 To aa.Length - 1
                             If aa.Substring(aa1, 1) = "√" Then
-                                g3.DrawString("√", fnt, Brushes.Black, dd, yy - 12)
+                                g3.DrawString("√", fnt, Brushes.Black, dd + adr, yy - 12)
                                 ss1 = dd + 15 + 5
                                 dd = dd + 15 + 2
                                 ccs = 6
@@ -602,6 +610,14 @@ Public Class Form25
                                 End If
                             End If
                         Next
+                        If ccs = 6 Then
+                            sap = dd + 5
+                            If sap > ssp1 And ssp1 > 0 Then
+                                g3.DrawLine(pen1b, ss1 + adr, yy - 11, ssp1 + adr, yy - 11) ' yy-12を-11にした
+                            Else
+                                g3.DrawLine(pen1b, ss1 + adr, yy - 11, sap + adr, yy - 11) ' yy-12を-11にした
+                            End If
+                        End If
                         For bb1 = 0 To bb.Length - 1
                             If bb.Substring(bb1, 1) >= "a" And bb.Substring(bb1, 1) <= "z" Then
                                 g3.DrawString(bb.Substring(bb1, 1), fntcc, Brushes.Black, xx + gyoucounta + 5 + 15 * bb1, 23 + yy - 12 + -5 + 2)

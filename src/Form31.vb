@@ -780,7 +780,7 @@ Public Class Form31
                                                                                     nn = 0
                                                                                     For ib = 0 To tb1.Length - 1
                                                                                         If tb1.Substring(ib, 1) = "√" Then
-                                                                                            g3.DrawString("√", fnt, Brushes.Black, yy1, yy - 12)
+                                                                                            g3.DrawString("√", fnt, Brushes.Black, yy1 + p, yy - 12)
                                                                                             w1 = yy1 + 15 + 5
                                                                                             yy1 = yy1 + 15 + 2
                                                                                             r = 6
@@ -810,6 +810,14 @@ Public Class Form31
                                                                                             End If
                                                                                         End If
                                                                                     Next
+                                                                                    If r = 6 Then
+                                                                                        wt = yy1 + 5
+                                                                                        If wt > nn And nn > 0 Then
+                                                                                            g3.DrawLine(pen1b, w1 + p, yy - 11, nn + p, yy - 11)
+                                                                                        Else
+                                                                                            g3.DrawLine(pen1b, w1 + p, yy - 11, wt + p, yy - 11)
+                                                                                        End If
+                                                                                    End If
 
                                                                                     For t = 0 To tb2.Length - 1
                                                                                         If tb2.Substring(t, 1) >= CHR(&H61) And tb2.Substring(t, 1) <= CHR(122) Then

@@ -321,7 +321,7 @@ Public Class Form45
                                                                         zline1 = 0
                                                                         For j As Integer = 0 To dai1.Length - 1
                                                                             If dai1.Substring(j, 1) = "√" Then ' 根号
-                                                                                g.DrawString("√", fnt, Brushes.Black, xlong1, yy - 12)
+                                                                                g.DrawString("√", fnt, Brushes.Black, xlong1 + xx2, yy - 12)
                                                                                 xline1 = xlong1 + 15 + 5
                                                                                 xlong1 = xlong1 + 15 + 2
                                                                                 kane = 6
@@ -347,6 +347,14 @@ Public Class Form45
                                                                                 End If
                                                                             End If
                                                                         Next
+                                                                        If kane = 6 Then
+                                                                            xline2 = xlong1 + 5
+                                                                            If xline2 > xline3 And xline3 > 0 Then
+                                                                                g.DrawLine(pen1b, xline1 + xx2, yy - 11, xline3 + xx2, yy - 11)
+                                                                            Else
+                                                                                g.DrawLine(pen1b, xline1 + xx2, yy - 11, xline2 + xx2, yy - 11)
+                                                                            End If
+                                                                        End If
                                                                         '分母
                                                                         For j As Integer = 0 To dai2.Length - 1
                                                                             If dai2.Substring(j, 1) >= "a" And dai2.Substring(j, 1) <= "z" Then
@@ -678,7 +686,7 @@ Public Class Form45
                                                                         zline1 = 0
                                                                         For j As Integer = 0 To dai1.Length - 1
                                                                             If dai1.Substring(j, 1) = "√" Then ' 根号
-                                                                                g3.DrawString("√", fnt, Brushes.Black, xlong1, yy - 12)
+                                                                                g3.DrawString("√", fnt, Brushes.Black, xlong1 + xx2, yy - 12)
                                                                                 xline1 = xlong1 + 15 + 5
                                                                                 xlong1 = xlong1 + 15 + 2
                                                                                 kane = 6
@@ -704,6 +712,14 @@ Public Class Form45
                                                                                 End If
                                                                             End If
                                                                         Next
+                                                                        If kane = 6 Then
+                                                                            xline2 = xlong1 + 5
+                                                                            If xline2 > xline3 And xline3 > 0 Then
+                                                                                g3.DrawLine(pen1b, xline1 + xx2, yy - 11, xline3 + xx2, yy - 11)
+                                                                            Else
+                                                                                g3.DrawLine(pen1b, xline1 + xx2, yy - 11, xline2 + xx2, yy - 11)
+                                                                            End If
+                                                                        End If
                                                                         '分母
                                                                         For j As Integer = 0 To dai2.Length - 1
                                                                             If dai2.Substring(j, 1) >= "a" And dai2.Substring(j, 1) <= "z" Then

@@ -339,7 +339,7 @@ Public Class Form5
                         ' A √ inside the numerator sets k to where its overline starts, j = 6 to
                         ' widen the bar, and uekomax = 2 to nudge the denominator right.
                         If ho1.Substring(kat, 1) = "√" Then
-                            g.DrawString("√", fnt, Brushes.Black, l, yy - 12)
+                            g.DrawString("√", fnt, Brushes.Black, l + r, yy - 12)
                             k = l + 15 + 5 : l = l + 15 + 2
                             j = 6
                             uekomax = 2 '上の添え字
@@ -363,6 +363,14 @@ Public Class Form5
                             maru = l + 5 - 14
                         End If
                     Next
+                    If j = 6 Then
+                        m = l + 5
+                        If m > maru And maru > 0 Then
+                            g.DrawLine(pen1b, k + r, yy - 12 + 1, maru + r, yy - 12 + 1)
+                        Else
+                            g.DrawLine(pen1b, k + r, yy - 12 + 1, m + r, yy - 12 + 1)
+                        End If
+                    End If
 
                     ' Denominator characters are placed in 15 px steps, 23 px below the numerator
                     ' row.
@@ -662,7 +670,7 @@ Public Class Form5
                     For kat = 0 To ho1.Length - 1
 
                         If ho1.Substring(kat, 1) = "√" Then
-                            g3.DrawString("√", fnt, Brushes.Black, l, yy - 12)
+                            g3.DrawString("√", fnt, Brushes.Black, l + r, yy - 12)
                             k = l + 15 + 5 : l = l + 15 + 2
                             j = 6
                             uekomax = 2 '上の添え字
@@ -686,6 +694,14 @@ Public Class Form5
                             maru = l + 5 - 14
                         End If
                     Next
+                    If j = 6 Then
+                        m = l + 5
+                        If m > maru And maru > 0 Then
+                            g3.DrawLine(pen1b, k + r, yy - 12 + 1, maru + r, yy - 12 + 1)
+                        Else
+                            g3.DrawLine(pen1b, k + r, yy - 12 + 1, m + r, yy - 12 + 1)
+                        End If
+                    End If
 
                     For kat = 0 To ho2.Length - 1
                         If ho2.Substring(kat, 1) >= "a" And

@@ -660,7 +660,7 @@ Public Class Form51
                         j4 = 0
                         For y = 0 To main.Length - 1
                             If main.Substring(y, 1) = "√" Then
-                                g3.DrawString("√", fnt, Brushes.Black, j, yy - 12)
+                                g3.DrawString("√", fnt, Brushes.Black, j + d1, yy - 12)
                                 j2 = j + 15 + 5
                                 j = j + 15 + 2
                                 j1 = 6
@@ -683,6 +683,15 @@ Public Class Form51
                                 If main.Substring(y, 1) = "+" Or main.Substring(y, 1) = "-" Then j4 = j + 5 - 14
                             End If
                         Next
+                        If j1 = 6 Then
+                            j3 = j + 5
+                            If j3 > j4 And j4 > 0 Then
+                                g3.DrawLine(pen1b, j2 + d1, yy - 11, j4 + d1, yy - 11)
+                            Else
+                                g3.DrawLine(pen1b, j2 + d1, yy - 11, j3 + d1, yy - 11)
+
+                            End If
+                        End If
                         For i1 = 0 To sub0.Length - 1
                             If sub0.Substring(i1, 1) >= "a" And sub0.Substring(i1, 1) <= "z" Then
                                 g3.DrawString(sub0.Substring(i1, 1), fntcc, Brushes.Black, xx + x + 5 + 15 * i1, 23 + yy - 12 - 5 + 2)

@@ -342,7 +342,7 @@ Public Class Form55
                                                                                 cnt = 0
                                                                                 For ss = 0 To bun.Length - 1
                                                                                     If bun.Substring(ss, 1) = "√" Then   '√
-                                                                                        g.DrawString("√", fnt, Brushes.Black, startxs, yy - 12)
+                                                                                        g.DrawString("√", fnt, Brushes.Black, startxs + suki, yy - 12)
                                                                                         ' hannyu is reused as a pixel x here, 20 px right of
                                                                                         ' the √.
                                                                                         hannyu = startxs + 15 + 5
@@ -370,6 +370,17 @@ Public Class Form55
                                                                                         End If
                                                                                     End If
                                                                                 Next
+                                                                                If kk = 6 Then
+                                                                                    suu = startxs + 5              '  suu :最後の+-ではない文字
+                                                                                    ' cnt stays 0 when no sign follows the root, and the
+                                                                                    ' overline then runs to 5 px past the last numerator
+                                                                                    ' character.
+                                                                                    If suu > cnt And cnt > 0 Then
+                                                                                        g.DrawLine(pen1b, hannyu + suki, yy - 11, cnt + suki, yy - 11)
+                                                                                    Else
+                                                                                        g.DrawLine(pen1b, hannyu + suki, yy - 11, suu + suki, yy - 11)
+                                                                                    End If
+                                                                                End If
                                                                                 '
                                                                                 For ss = 0 To s1.Length - 1
                                                                                     If s1.Substring(ss, 1) >= "a" And s1.Substring(ss, 1) <= "z" Then
@@ -710,7 +721,7 @@ Public Class Form55
                                                                                 cnt = 0
                                                                                 For ss = 0 To bun.Length - 1
                                                                                     If bun.Substring(ss, 1) = "√" Then   '√
-                                                                                        g3.DrawString("√", fnt, Brushes.Black, startxs, yy - 12)
+                                                                                        g3.DrawString("√", fnt, Brushes.Black, startxs + suki, yy - 12)
                                                                                         hannyu = startxs + 15 + 5
                                                                                         startxs = startxs + 15 + 2
                                                                                         kk = 6
@@ -736,6 +747,14 @@ Public Class Form55
                                                                                         End If
                                                                                     End If
                                                                                 Next
+                                                                                If kk = 6 Then
+                                                                                    suu = startxs + 5              '  suu :最後の+-ではない文字
+                                                                                    If suu > cnt And cnt > 0 Then
+                                                                                        g3.DrawLine(pen1b, hannyu + suki, yy - 11, cnt + suki, yy - 11)
+                                                                                    Else
+                                                                                        g3.DrawLine(pen1b, hannyu + suki, yy - 11, suu + suki, yy - 11)
+                                                                                    End If
+                                                                                End If
                                                                                 '
                                                                                 For ss = 0 To s1.Length - 1
                                                                                     If s1.Substring(ss, 1) >= "a" And s1.Substring(ss, 1) <= "z" Then

@@ -703,6 +703,14 @@ Public Class Form6
                                 End If
                             End If
                         Next
+                        If l = 6 Then
+                            owari = k + 5
+                            If owari > n And n > 0 Then
+                                g3.DrawLine(pen1b, m + hosei, yy - 11, n + hosei, yy - 11)
+                            Else
+                                g3.DrawLine(pen1b, m + hosei, yy - 11, owari + hosei, yy - 11)
+                            End If
+                        End If
                         For chisei = 0 To stbunbo.Length - 1
                             If stbunbo.Substring(chisei, 1) >= "a" And stbunbo.Substring(chisei, 1) <= "z" Then
                                 g3.DrawString(stbunbo.Substring(chisei, 1), fonttype3, Brushes.Black, xx + i + 5 + 15 * chisei, 23 + yy - 12 - 5 + 2)

@@ -839,7 +839,7 @@ Public Class Form61
                                                                                     itt = 0
                                                                                     For i = 0 To zz.Length - 1
                                                                                         If zz.Substring(i, 1) = "√" Then
-                                                                                            g3.DrawString("√", fnt, Brushes.Black, justx, yy - 12)
+                                                                                            g3.DrawString("√", fnt, Brushes.Black, justx + hosei, yy - 12)
                                                                                             ii = justx + 15 + 5
                                                                                             justx += 15 + 2
                                                                                             sita = 6
@@ -867,6 +867,14 @@ Public Class Form61
                                                                                             If sita = 6 Then If zz.Substring(i, 1) = "+" Or zz.Substring(i, 1) = "-" Then itt = justx + 5 - 14
                                                                                         End If
                                                                                     Next
+                                                                                    If sita = 6 Then
+                                                                                        suu = justx + 5
+                                                                                        If suu > itt And itt > 0 Then
+                                                                                            g3.DrawLine(pen1b, ii + hosei, yy - 11, itt + hosei, yy - 11)
+                                                                                        Else
+                                                                                            g3.DrawLine(pen1b, ii + hosei, yy - 11, suu + hosei, yy - 11)
+                                                                                        End If
+                                                                                    End If
 
                                                                                     For i = 0 To za.Length - 1
                                                                                         If za.Substring(i, 1) >= "a" And za.Substring(i, 1) <= "z" Then

@@ -267,7 +267,7 @@ Public Class Form65
                                                                                     ' fraction bar by 6 px, and iin2 = 2 moves the
                                                                                     ' denominator 2 px right.
                                                                                     If st0.Substring(isu, 1) = "√" Then
-                                                                                        g.DrawString("√", fnt, Brushes.Black, ifx, yy - 12)
+                                                                                        g.DrawString("√", fnt, Brushes.Black, ifx + idx, yy - 12)
                                                                                         ifj = ifx + 15 + 5
                                                                                         ifx = ifx + 15 + 2
                                                                                         ifi = 6
@@ -300,6 +300,14 @@ Public Class Form65
                                                                                         End If
                                                                                     End If
                                                                                 Next
+                                                                                If ifi = 6 Then
+                                                                                    ii = ifx + 5
+                                                                                    If ii > in1 And in1 > 0 Then
+                                                                                        g.DrawLine(pen1b, ifj + idx, yy - 11, in1 + idx, yy - 11)
+                                                                                    Else
+                                                                                        g.DrawLine(pen1b, ifj + idx, yy - 11, ii + idx, yy - 11)
+                                                                                    End If
+                                                                                End If
                                                                                 For isu = 0 To st1.Length - 1
                                                                                     If st1.Substring(isu, 1) >= "a" And st1.Substring(isu, 1) <= "z" Then
                                                                                         g.DrawString(st1.Substring(isu, 1), fntcc, Brushes.Black, xx + ix + 5 + 15 * isu, 23 + yy - 12 - 5 + 2)
@@ -581,7 +589,7 @@ Public Class Form65
                                                                                 ifi = 0 : ifj = 0 : in1 = 0 : iin2 = 0 : ii = 0
                                                                                 For isu = 0 To st0.Length - 1
                                                                                     If st0.Substring(isu, 1) = "√" Then
-                                                                                        g3.DrawString("√", fnt, Brushes.Black, ifx, yy - 12)
+                                                                                        g3.DrawString("√", fnt, Brushes.Black, ifx + idx, yy - 12)
                                                                                         ifj = ifx + 15 + 5
                                                                                         ifx = ifx + 15 + 2
                                                                                         ifi = 6
@@ -611,6 +619,14 @@ Public Class Form65
                                                                                         End If
                                                                                     End If
                                                                                 Next
+                                                                                If ifi = 6 Then
+                                                                                    ii = ifx + 5
+                                                                                    If ii > in1 And in1 > 0 Then
+                                                                                        g3.DrawLine(pen1b, ifj + idx, yy - 11, in1 + idx, yy - 11)
+                                                                                    Else
+                                                                                        g3.DrawLine(pen1b, ifj + idx, yy - 11, ii + idx, yy - 11)
+                                                                                    End If
+                                                                                End If
                                                                                 For isu = 0 To st1.Length - 1
                                                                                     If st1.Substring(isu, 1) >= "a" And st1.Substring(isu, 1) <= "z" Then
                                                                                         g3.DrawString(st1.Substring(isu, 1), fntcc, Brushes.Black, xx + ix + 5 + 15 * isu, 23 + yy - 12 - 5 + 2)

@@ -656,7 +656,7 @@ Public Class Form7
                     Dim migou As Integer = 0
                     For l = 0 To n1.Length - 1
                         If n1.Substring(l, 1) = "√" Then
-                            g3.DrawString("√", fonttype1, Brushes.Black, koordinateX, yy - 12)
+                            g3.DrawString("√", fonttype1, Brushes.Black, koordinateX + hosei, yy - 12)
                             ruukigou = koordinateX + 15 + 5 'ルート記号の横線の終点位置
                             koordinateX = koordinateX + 15 + 2 '数を印刷する座標
                             ruutokeisan = 6
@@ -682,6 +682,14 @@ Public Class Form7
                             End If
                         End If
                     Next
+                    If ruutokeisan = 6 Then
+                        akikeisan = koordinateX + 5 + 1 - 1
+                        If akikeisan > migou And migou > 0 Then
+                            g3.DrawLine(pen1b, ruukigou + hosei, yy - 11, migou + hosei, yy - 11) '横線を引く
+                        Else
+                            g3.DrawLine(pen1b, ruukigou + hosei, yy - 11, akikeisan + hosei, yy - 11) '横線を引く
+                        End If
+                    End If
                     For l = 0 To n2.Length - 1
                         If n2.Substring(l, 1) >= "a" And n2.Substring(l, 1) <= "z" Then
                             g3.DrawString(n2.Substring(l, 1), fonttype3, Brushes.Black, xx + i + 5 + 15 * l, 23 + yy - 12 - 5 + 2)

@@ -805,7 +805,7 @@ Public Class Form71
 
                                                                                     For j = 0 To p.Length - 1
                                                                                         If p.Substring(j, 1) = "√" Then
-                                                                                            g3.DrawString("√", fnt, Brushes.Black, i, yy - 12)
+                                                                                            g3.DrawString("√", fnt, Brushes.Black, i + h, yy - 12)
                                                                                             l = i + 15 + 5
                                                                                             i = i + 15 + 2
                                                                                             k = 6
@@ -834,6 +834,15 @@ Public Class Form71
 
 
                                                                                     Next
+                                                                                    If k = 6 Then
+                                                                                        m = i + 5
+                                                                                        If m > n And n > 0 Then
+                                                                                            g3.DrawLine(pen1b, l + h, yy - 11, n + h, yy - 11)
+                                                                                        Else
+                                                                                            g3.DrawLine(pen1b, l + h, yy - 11, m + h, yy - 11)
+                                                                                        End If
+
+                                                                                    End If
                                                                                     For j = 0 To q.Length - 1
 
                                                                                         If q.Substring(j, 1) >= "a" And q.Substring(j, 1) <= "z" Then

@@ -313,7 +313,7 @@ Public Class Form75
 
                             For h = 0 To mo1.Length - 1
                                 If mo1.Substring(h, 1) = "√" Then
-                                    g.DrawString("√", Me.fnt, Brushes.Black, n11, yy - 12)
+                                    g.DrawString("√", Me.fnt, Brushes.Black, n11 + su1, yy - 12)
                                     n = n11 + 15 + 5
                                     n11 = n11 + 15 + 2
                                     m11 = 6
@@ -353,6 +353,15 @@ Public Class Form75
                                     End If
                                 End If
                             Next
+                            If m11 = 6 Then
+
+                                m1 = n11 + 5
+                                If m1 > na And na > 0 Then
+                                    g.DrawLine(pen1b, n + su1, yy - 11, na + su1, yy - 11)
+                                Else
+                                    g.DrawLine(pen1b, n + su1, yy - 11, m1 + su1, yy - 11)
+                                End If
+                            End If
 
                             For h = 0 To mo2.Length - 1
                                 If mo2.Substring(h, 1) >= "a" And mo2.Substring(h, 1) <= "z" Then
@@ -365,8 +374,6 @@ Public Class Form75
 
                             ' The bar length follows the denominator. Example: "1" over "12" gives
                             ' m = 2*13+5 = 31, a bar from +5 to +44, and k1 advances 31+12 = 43.
-                            ' In this branch, a √ in the numerator sets m11, but no overline is
-                            ' drawn for it.
                             m = mo2.ToString.Length * 13 + 5
                             g.DrawLine(pen1b, xx + k1 + 5, 25 + yy - 12, xx + k1 + m + 13, 25 + yy - 12)
 
@@ -672,7 +679,7 @@ Public Class Form75
 
                             For h = 0 To mo1.Length - 1
                                 If mo1.Substring(h, 1) = "√" Then
-                                    g3.DrawString("√", Me.fnt, Brushes.Black, n11, yy - 12)
+                                    g3.DrawString("√", Me.fnt, Brushes.Black, n11 + su1, yy - 12)
                                     n = n11 + 15 + 5
                                     n11 = n11 + 15 + 2
                                     m11 = 6
@@ -709,6 +716,15 @@ Public Class Form75
                                     End If
                                 End If
                             Next
+                            If m11 = 6 Then
+
+                                m1 = n11 + 5
+                                If m1 > na And na > 0 Then
+                                    g3.DrawLine(pen1b, n + su1, yy - 11, na + su1, yy - 11)
+                                Else
+                                    g3.DrawLine(pen1b, n + su1, yy - 11, m1 + su1, yy - 11)
+                                End If
+                            End If
 
                             For h = 0 To mo2.Length - 1
                                 If mo2.Substring(h, 1) >= "a" And mo2.Substring(h, 1) <= "z" Then

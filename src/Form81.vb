@@ -530,7 +530,7 @@ Public Class Form81
                     pmPos = 0
                     For idx As Integer = 0 To bunsi.Length - 1
                         If bunsi.Substring(idx, 1) = "√" Then
-                            g3.DrawString("√", fnt, Brushes.Black, xpos, yy - 12)
+                            g3.DrawString("√", fnt, Brushes.Black, xpos + zure, yy - 12)
                             rootStart = xpos + 15 + 5
                             xpos = xpos + 15 + 2
                             rootW = 6
@@ -556,6 +556,14 @@ Public Class Form81
                             End If
                         End If
                     Next
+                    If rootW = 6 Then
+                        rootEnd = xpos + 5
+                        If rootEnd > pmPos And pmPos > 0 Then
+                            g3.DrawLine(pen1b, rootStart + zure, yy - 11, pmPos + zure, yy - 11)
+                        Else
+                            g3.DrawLine(pen1b, rootStart + zure, yy - 11, rootEnd + zure, yy - 11)
+                        End If
+                    End If
                     For idx As Integer = 0 To bunbo.Length - 1
                         If bunbo.Substring(idx, 1) >= "a" And bunbo.Substring(idx, 1) <= "z" Then
                             g3.DrawString(bunbo.Substring(idx, 1), fntcc, Brushes.Black, xx + yoko + 5 + 15 * idx, 23 + yy - 12 - 5 + 2)

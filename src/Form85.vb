@@ -355,7 +355,7 @@ Public Class Form85
                                                                                 mozio3 = 0
                                                                                 For loopx = 0 To tmp.Length - 1        'tmpの文字数
                                                                                     If tmp.Substring(loopx, 1) = "√" Then
-                                                                                        g.DrawString("√", fnt, Brushes.Black, ii, yy - 12)   '1文字表示
+                                                                                        g.DrawString("√", fnt, Brushes.Black, ii + jx, yy - 12)   '1文字表示
                                                                                         mozio = ii + 15 + 5
                                                                                         ii = ii + 15 + 2
                                                                                         mozioo = 6
@@ -385,6 +385,14 @@ Public Class Form85
                                                                                         End If
                                                                                     End If
                                                                                 Next
+                                                                                If mozioo = 6 Then
+                                                                                    mozio2 = ii + 5
+                                                                                    If mozio2 > mozio3 And mozio3 > 0 Then
+                                                                                        g.DrawLine(pen1b, mozio + jx, yy - 11, mozio3 + jx, yy - 11)                '++の上線
+                                                                                    Else
+                                                                                        g.DrawLine(pen1b, mozio + jx, yy - 11, mozio2 + jx, yy - 11)                '++の上線
+                                                                                    End If
+                                                                                End If
                                                                                 For loopx = 0 To tmp1.Length - 1       'tmp1の文字数
                                                                                     If tmp1.Substring(loopx, 1) >= "a" And tmp1.Substring(loopx, 1) <= "z" Then
                                                                                         g.DrawString(tmp1.Substring(loopx, 1), fntcc, Brushes.Black, xx + w + 5 + (15 * loopx), 23 + yy - 12 - 5 + 2)   '1文字表示
@@ -715,7 +723,7 @@ Public Class Form85
                                                                                 mozio3 = 0
                                                                                 For loopx = 0 To tmp.Length - 1        'tmpの文字数
                                                                                     If tmp.Substring(loopx, 1) = "√" Then
-                                                                                        g3.DrawString("√", fnt, Brushes.Black, ii, yy - 12)   '1文字表示
+                                                                                        g3.DrawString("√", fnt, Brushes.Black, ii + jx, yy - 12)   '1文字表示
                                                                                         mozio = ii + 15 + 5
                                                                                         ii = ii + 15 + 2
                                                                                         mozioo = 6
@@ -745,6 +753,14 @@ Public Class Form85
                                                                                         End If
                                                                                     End If
                                                                                 Next
+                                                                                If mozioo = 6 Then
+                                                                                    mozio2 = ii + 5
+                                                                                    If mozio2 > mozio3 And mozio3 > 0 Then
+                                                                                        g3.DrawLine(pen1b, mozio + jx, yy - 11, mozio3 + jx, yy - 11)                '++の上線
+                                                                                    Else
+                                                                                        g3.DrawLine(pen1b, mozio + jx, yy - 11, mozio2 + jx, yy - 11)                '++の上線
+                                                                                    End If
+                                                                                End If
                                                                                 For loopx = 0 To tmp1.Length - 1       'tmp1の文字数
                                                                                     If tmp1.Substring(loopx, 1) >= "a" And tmp1.Substring(loopx, 1) <= "z" Then
                                                                                         g3.DrawString(tmp1.Substring(loopx, 1), fntcc, Brushes.Black, xx + w + 5 + (15 * loopx), 23 + yy - 12 - 5 + 2)   '1文字表示

@@ -635,7 +635,7 @@ Public Class Form91
                     syou = 0
                     For j = 0 To s1.Length - 1
                         If s1.Substring(j, 1) = "√" Then
-                            g3.DrawString("√", fnt, Brushes.Black, xx1, yy - 12)
+                            g3.DrawString("√", fnt, Brushes.Black, xx1 + hhuyou, yy - 12)
                             huyou2 = xx1 + 15 + 5
                             xx1 += (15 + 2)
                             huyou1 = 6
@@ -659,6 +659,14 @@ Public Class Form91
                             If s1.Substring(j, 1) = "+" Or s1.Substring(j, 1) = "-" Then syou = xx1 + 5 - 14
                         End If
                     Next
+                    If huyou1 = 6 Then
+                        huyou3 = xx1 + 5
+                        If huyou3 > syou And syou > 0 Then
+                            g3.DrawLine(pen1b, huyou2 + hhuyou, yy - 11, syou + hhuyou, yy - 11)
+                        Else
+                            g3.DrawLine(pen1b, huyou2 + hhuyou, yy - 11, huyou3 + hhuyou, yy - 11)
+                        End If
+                    End If
                     For j = 0 To s2.Length - 1
                         If s2.Substring(j, 1) >= "a" And s2.Substring(j, 1) <= "z" Then
                             g3.DrawString(s2.Substring(j, 1), fntcc, Brushes.Black, xx + sp + 5 + 15 * j, 23 + yy - 12 - 5 + 2)

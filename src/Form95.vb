@@ -307,7 +307,7 @@ Partial Public Class Form95
                         saz = 0
                         For gg = 0 To st1.Length - 1
                             If st1.Substring(gg, 1) = "√" Then
-                                g.DrawString("√", fnt, Brushes.Black, x, yy - 12)
+                                g.DrawString("√", fnt, Brushes.Black, x + syou, yy - 12)
                                 gx = x + 15 + 5
                                 x = x + 15 + 2
                                 solei = 6
@@ -333,6 +333,14 @@ Partial Public Class Form95
                                 End If
                             End If
                         Next
+                        If solei = 6 Then
+                            sx = x + 5
+                            If sx > saz And saz > 0 Then
+                                g.DrawLine(pen1b, gx + syou, yy - 11, saz + syou, yy - 11)
+                            Else
+                                g.DrawLine(pen1b, gx + syou, yy - 11, sx + syou, yy - 11)
+                            End If
+                        End If
                         For ggg = 0 To st2.Length - 1
                             If st2.Substring(ggg, 1) >= "a" And st2.Substring(ggg, 1) <= "z" Then
                                 g.DrawString(st2.Substring(ggg, 1), fntcc, Brushes.Black, xx + ww + 5 + ggg * 15, (23 + yy - 12 - 5) + 2)
@@ -586,7 +594,7 @@ Partial Public Class Form95
                         saz = 0
                         For gg = 0 To st1.Length - 1
                             If st1.Substring(gg, 1) = "√" Then
-                                g3.DrawString("√", fnt, Brushes.Black, x, yy - 12)
+                                g3.DrawString("√", fnt, Brushes.Black, x + syou, yy - 12)
                                 gx = x + 15 + 5
                                 x = x + 15 + 2
                                 solei = 6
@@ -612,6 +620,14 @@ Partial Public Class Form95
                                 End If
                             End If
                         Next
+                        If solei = 6 Then
+                            sx = x + 5
+                            If sx > saz And saz > 0 Then
+                                g3.DrawLine(pen1b, gx + syou, yy - 11, saz + syou, yy - 11)
+                            Else
+                                g3.DrawLine(pen1b, gx + syou, yy - 11, sx + syou, yy - 11)
+                            End If
+                        End If
                         For ggg = 0 To st2.Length - 1
                             If st2.Substring(ggg, 1) >= "a" And st2.Substring(ggg, 1) <= "z" Then
                                 g3.DrawString(st2.Substring(ggg, 1), fntcc, Brushes.Black, xx + ww + 5 + ggg * 15, (23 + yy - 12 - 5) + 2)
