@@ -1020,6 +1020,8 @@ Public Class Form11
             st = st.Remove(0, 1)
         Next
 
+        bbw.Dispose()
+        aaw.Dispose()
     End Sub
 
     ''' <summary>

@@ -449,6 +449,8 @@ Public Class Form12
             End If
             st = st.Remove(0, 1)
         Next
+        g11.Dispose()
+        img11.Dispose()
     End Sub
     ''' <summary>
     ''' Same layout as gyou2, but drawn on g3. It has no Þ, Ý or £ handling, and its denominators

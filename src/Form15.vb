@@ -425,6 +425,8 @@ Public Class Form15
             End If
             st = st.Remove(0, 1)
         Next
+        bg.Dispose()
+        bimg.Dispose()
     End Sub
     ''' <summary>
     ''' Same layout rules as gyou2, but drawn onto g3, which is the 300 × 600 img3. A change to the
@@ -696,6 +698,8 @@ Public Class Form15
             End If
             st = st.Remove(0, 1)
         Next
+        bg.Dispose()
+        bimg.Dispose()
     End Sub
     ''' <summary>
     ''' Fills mondai, monkotas, moniti, za and kotacan1–kotacan6 for the six selected problem kinds.

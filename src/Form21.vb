@@ -905,6 +905,8 @@ Public Class Form21
             st = st.Remove(0, 1)
         Next
 
+        gck.Dispose()
+        bmpk.Dispose()
     End Sub
 
     ''' <summary>

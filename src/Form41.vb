@@ -807,6 +807,8 @@ Public Class Form41
             st = st.Remove(0, 1)
 
         Next
+        ga.Dispose()
+        imga.Dispose()
     End Sub
     ''' <summary>
     ''' Measures the angle at vertex (x2,y2) between the rays to (x1,y1) and (x3,y3), and can mark

@@ -885,6 +885,8 @@ Public Class Form55
             st = st.Remove(0, 1)
         Next
 
+        g5.Dispose()
+        img5.Dispose()
     End Sub
 
 

@@ -805,6 +805,8 @@ Public Class Form6
             End If
             st = st.Remove(0, 1)
         Next
+        g11.Dispose()
+        img11.Dispose()
     End Sub
 
     ''' <summary>

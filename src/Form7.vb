@@ -521,6 +521,8 @@ Public Class Form7
             End If
             st = st.Remove(0, 1)
         Next
+        gp.Dispose()
+        pi.Dispose()
     End Sub
 
     ''' <summary>
@@ -789,6 +791,8 @@ Public Class Form7
             End If
             st = st.Remove(0, 1)
         Next
+        gp.Dispose()
+        pi.Dispose()
     End Sub
     ''' <summary>
     ''' Copies the 610x864 preview canvas, not the full-resolution page. Passing True keeps the
