@@ -31,9 +31,17 @@ Module Kotae
                              done.Set()
                          End Try
                      End Sub)
-            done.Wait()
+            If Not done.Wait(TimeSpan.FromMinutes(5)) Then Throw New TimeoutException("The window did not answer within five minutes.")
         End Using
         If err IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(err).Throw()
+    End Sub
+
+    ''' <summary>
+    ''' Types text into a combo box as the keyboard does; under Mono it lands in the box's edit
+    ''' field. Setting Text instead would pick the list item that matches in any case.
+    ''' </summary>
+    Sub Utsu(combo As Object, text As String)
+        CType(GetType(ComboBox).GetField("textbox_ctrl", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(combo), TextBox).Text = text
     End Sub
 
     ''' <summary>

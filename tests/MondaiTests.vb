@@ -27,6 +27,21 @@ Public Class MondaiTests
     End Sub
 
     ''' <summary>
+    ''' Set A's type 2 ends even when its first draws, kaku(1) = 300 and kaku(2) = 239 from seed
+    ''' 4472, leave no room for kaku(3).
+    ''' </summary>
+    <Fact>
+    Public Sub SetAType2EndsWhenItsFirstPointsAreClose()
+        Ui(Sub()
+            Dim f = Mado("Form11")
+            f.Show()
+            GetType(円周角印刷.Form11).GetField("rnd", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, New Random(4472))
+            Oshi(f, "Button2")
+            Assert.Equal(2, f.monnum)
+        End Sub)
+    End Sub
+
+    ''' <summary>
     ''' Job 10: a click on the preview asks, and Yes puts the picture on the clipboard, as X sees it.
     ''' </summary>
     <Fact>

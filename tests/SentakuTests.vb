@@ -22,7 +22,8 @@ Public Class SentakuTests
     ''' <summary>
     ''' Job 6: each selection window copies one code to all six boxes, refuses a code that is not in
     ''' its list, and prints six problems chosen from set A and its own set on its problem and
-    ''' answer sheets, all with different answers.
+    ''' answer sheets, all with different answers. A code typed in lower case
+    ''' counts as its list item.
     ''' </summary>
     <Fact>
     Public Sub EverySelectionWindowPrintsSixChosenProblems()
@@ -41,6 +42,7 @@ Public Class SentakuTests
                    Assert.False(Mado("Form" & n & "6").Visible)
                    Kaku(f, {"A1", "A2", "A3"})
                    Ko(f, "ComboBox" & wrong).Text = If(wrong > 3, own, "A" & wrong)
+                   Utsu(Ko(f, "ComboBox1"), "a1")
                    Oshi(f, "Button1")
                    Dim kotae = Enumerable.Range(1, 6).Select(Function(k) CStr(f.monkotas(k))).ToList()
                    Assert.DoesNotContain("", kotae)
@@ -82,7 +84,8 @@ Public Class SentakuTests
 
     ''' <summary>
     ''' Job 7: Form5's 問題選択 buttons fill their rows, a code not in the list is refused, and
-    ''' 印刷実行 makes twelve problems with different answers and opens Form6 and Form7.
+    ''' 印刷実行 makes twelve problems with different answers, a lower-case code among them, and opens
+    ''' Form6 and Form7.
     ''' </summary>
     <Fact>
     Public Sub TwelveProblemSelectionFillsRowsAndPrints()
@@ -101,6 +104,7 @@ Public Class SentakuTests
                Assert.StartsWith("(12)の入力値がありません。", Kotaeru(Sub() Oshi(f, "Button1")).Single())
                Assert.False(Mado("Form6").Visible)
                Ko(f, "ComboBox12").Text = "J6"
+               Utsu(Ko(f, "ComboBox2"), "b2")
                Oshi(f, "Button1")
                Dim kotae = Enumerable.Range(1, 12).Select(Function(k) CStr(f.monkotas(k))).ToList()
                Assert.DoesNotContain("", kotae)
