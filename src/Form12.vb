@@ -452,11 +452,10 @@ Public Class Form12
         g11.Dispose()
         img11.Dispose()
     End Sub
-    ''' <summary>
-    ''' Same layout as gyou2, but drawn on g3. It has no Þ, Ý or £ handling, and its denominators
-    ''' only tell letters from other characters, so those markers and ^, ß and á in a denominator
-    ''' are drawn as plain characters.
 
+    ''' <summary>
+    ''' With copy set to True, the image stays on the clipboard after the application exits.
+    ''' </summary>
     Private Sub PictureBox1_MouseClick(sender As Object, e As MouseEventArgs) Handles PictureBox1.MouseClick
         Dim dr As DialogResult = MessageBox.Show("クリックボードにコピーしますか？", "", MessageBoxButtons.YesNo, MessageBoxIcon.Asterisk)
         If dr = DialogResult.Yes Then
