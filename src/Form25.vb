@@ -312,9 +312,9 @@ Public Class Form25
                         If ccs = 6 Then
                             sap = dd + 5
                             If sap > ssp1 And ssp1 > 0 Then
-                                g.DrawLine(pen1b, ss1 + adr, yy - 11, ssp1 + adr, yy - 11) ' yy-12を-11にした
+                                g.DrawLine(pen1b, ss1 + adr, yy - 11, ssp1 + adr, yy - 11)
                             Else
-                                g.DrawLine(pen1b, ss1 + adr, yy - 11, sap + adr, yy - 11) ' yy-12を-11にした
+                                g.DrawLine(pen1b, ss1 + adr, yy - 11, sap + adr, yy - 11)
                             End If
                         End If
                         For bb1 = 0 To bb.Length - 1
@@ -613,9 +613,9 @@ Public Class Form25
                         If ccs = 6 Then
                             sap = dd + 5
                             If sap > ssp1 And ssp1 > 0 Then
-                                g3.DrawLine(pen1b, ss1 + adr, yy - 11, ssp1 + adr, yy - 11) ' yy-12を-11にした
+                                g3.DrawLine(pen1b, ss1 + adr, yy - 11, ssp1 + adr, yy - 11)
                             Else
-                                g3.DrawLine(pen1b, ss1 + adr, yy - 11, sap + adr, yy - 11) ' yy-12を-11にした
+                                g3.DrawLine(pen1b, ss1 + adr, yy - 11, sap + adr, yy - 11)
                             End If
                         End If
                         For bb1 = 0 To bb.Length - 1

@@ -372,9 +372,6 @@ Public Class Form55
                                                                                 Next
                                                                                 If kk = 6 Then
                                                                                     suu = startxs + 5              '  suu :最後の+-ではない文字
-                                                                                    ' cnt stays 0 when no sign follows the root, and the
-                                                                                    ' overline then runs to 5 px past the last numerator
-                                                                                    ' character.
                                                                                     If suu > cnt And cnt > 0 Then
                                                                                         g.DrawLine(pen1b, hannyu + suki, yy - 11, cnt + suki, yy - 11)
                                                                                     Else
