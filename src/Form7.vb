@@ -515,8 +515,8 @@ Public Class Form7
                 End If
                 Dim sp As Integer = i
                 j = 0
-                ' The line step gg starts at 40, but each fraction reassigns it.
-                yy = yy + gg
+                ' Lines are 40 px apart; gg is only a fraction bar's length.
+                yy = yy + 40
                 i = 0
             End If
             st = st.Remove(0, 1)
@@ -786,7 +786,7 @@ Public Class Form7
                 End If
                 Dim sp As Integer = i
                 j = 0
-                yy = yy + gg
+                yy = yy + 40
                 i = 0
             End If
             st = st.Remove(0, 1)
